@@ -45,6 +45,8 @@ Public Class MelleLio
             Return _PrintDocument.DefaultPageSettings
         End Get
         Set(ByVal Value As System.Drawing.Printing.PageSettings)
+            ' As on the .NET Framework, Nothing gives new default page settings.
+            If Value Is Nothing Then Value = New System.Drawing.Printing.PageSettings
             _PrintDocument.DefaultPageSettings = Value
         End Set
     End Property

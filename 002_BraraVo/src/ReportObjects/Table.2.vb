@@ -402,7 +402,7 @@ Namespace ReportObjects
         Private _FontColor As System.Drawing.Color
 
         Private _Text As String
-        Property b() As String
+        Property Content() As String
             Get
                 Return _Text
             End Get
@@ -526,7 +526,7 @@ Namespace ReportObjects
         Sub New(ByVal Name As String, ByVal Value As String, ByVal x As Single, ByVal y As Single, ByVal width As Single, ByVal height As Single)
             ' Set up the initial rectangle
             Me.Name = Name
-            b = Value
+            Content = Value
             _rectangle.X = x
             _rectangle.Y = y
             _rectangle.Width = width
@@ -615,7 +615,7 @@ Namespace ReportObjects
             _FontColor = Color.FromName(Element.Attributes("FontColor").InnerText)
             _StringFormat.Alignment = CInt([Enum].Parse(_StringFormat.Alignment.GetType, Element.Attributes("Alignment").InnerText))
             _StringFormat.LineAlignment = CInt([Enum].Parse(_StringFormat.LineAlignment.GetType, Element.Attributes("LineAlignment").InnerText))
-            ' The element's inner text holds the content stored in b: fixed text, a parameter name
+            ' The element's inner text holds Content: fixed text, a parameter name
             ' or "table.column".
             _Text = Element.InnerText
             _Type = CInt([Enum].Parse(_Type.GetType, Element.Attributes("Type").InnerText))
@@ -636,7 +636,7 @@ Namespace ReportObjects
             Element.SetAttribute("Underline", CStr(_TextFont.Underline))
             Element.SetAttribute("Alignment", _StringFormat.Alignment.ToString)
             Element.SetAttribute("LineAlignment", _StringFormat.LineAlignment.ToString)
-            Element.InnerText = b
+            Element.InnerText = Content
             Element.SetAttribute("Type", _Type.ToString)
             Element.SetAttribute("ValueFormat", _ValueFormat.ToString)
         End Function
@@ -647,7 +647,7 @@ Namespace ReportObjects
             ' dragged. The stored rectangle is left unchanged. The raw text is drawn with no
             ' parameter or data lookup.
             Dim rect2 As RectangleF = GetNormalizedRectangle(_rectangle)
-            g.DrawString(Me.b, _TextFont, FontBrush, rect2, _StringFormat)
+            g.DrawString(Me.Content, _TextFont, FontBrush, rect2, _StringFormat)
             FontBrush.Dispose()
         End Sub
 
