@@ -11,7 +11,7 @@ Friend Class DataGridViewDatePickerCell
     Public Sub New()
     End Sub
 
-    Public Overridable Overloads ReadOnly Property EditType() As Type
+    Public Overrides ReadOnly Property EditType() As Type
         Get
             Return GetType(DataGridViewDatePickerEditingControl)
         End Get
@@ -158,7 +158,7 @@ Friend Class DataGridViewDatePickerEditingControl
         _dataGridView.NotifyCurrentCellDirty(True)
     End Sub
 
-    Protected Overridable Overloads Sub OnMouseWheel(ByVal e As MouseEventArgs)
+    Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)
         DroppedDown = False
         MyBase.OnMouseWheel(e)
     End Sub
@@ -275,7 +275,7 @@ Friend Class DataGridViewDatePickerEditingControl
     Const WM_KEYDOWN As Integer = &H100
     Const WM_KEYUP As Integer = &H101
 
-    Public Overridable Overloads Function PreProcessMessage(ByRef msg As Message) As Boolean
+    Public Overrides Function PreProcessMessage(ByRef msg As Message) As Boolean
         Dim key As Keys = CType(msg.WParam.ToInt32 And CInt(Keys.KeyCode), Keys)
         ' Return on an open calendar reports a value change and closes it; on a closed one it
         ' opens it. Either way the key is consumed.

@@ -12,7 +12,7 @@ Friend Class DataGridViewDropListCell
         MyBase.New()
     End Sub
 
-    Public Overridable Overloads ReadOnly Property EditType() As Type
+    Public Overrides ReadOnly Property EditType() As Type
         Get
             Return GetType(DataGridViewDropListEditingControl)
         End Get
@@ -247,7 +247,7 @@ Friend Class DataGridViewDropListEditingControl
         End Get
     End Property
 
-    Protected Overridable Overloads Sub OnMouseWheel(ByVal e As MouseEventArgs)
+    Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)
         Me.IsDroppedDown = False
         MyBase.OnMouseWheel(e)
     End Sub

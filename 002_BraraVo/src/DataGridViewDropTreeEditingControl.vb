@@ -148,7 +148,7 @@ Friend Class DataGridViewDropTreeEditingControl
         Else
             ' Do not select all the text, but
             ' position the caret at the end of the text
-            MyBase.TextBox1.SelectionStart = Me.Text.Length
+            MyBase.TextBox1.SelectionStart = MyBase.TextBox1.Text.Length
             ' Entering edit without selectAll marks the cell dirty even when the value never
             ' changes.
             NotifyDataGridViewOfValueChange()

@@ -35,7 +35,13 @@ Friend Class DataGridViewTextBoxCell
     End Function
 
     Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As System.Windows.Forms.DataGridViewCellStyle)
-        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        ' Mono's base puts its own text box in place of the grid's editor, and Mono gives the editor
+        ' its grid only after this call: there the base is left out and the editor gets its grid here.
+        If Type.GetType("Mono.Runtime") Is Nothing Then
+            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        Else
+            CType(Me.DataGridView.EditingControl, IDataGridViewEditingControl).EditingControlDataGridView = Me.DataGridView
+        End If
 
         Dim ctl As DataGridViewTextBoxEditingControl = TryCast(Me.DataGridView.EditingControl, DataGridViewTextBoxEditingControl)
         If ctl Is Nothing Then

@@ -137,7 +137,7 @@ Friend Class DataGridViewComboBoxEditingControl
         _dataGridView.NotifyCurrentCellDirty(True)
     End Sub
 
-    Protected Overridable Overloads Sub OnMouseWheel(ByVal e As MouseEventArgs)
+    Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)
         MyBase.DroppedDown = False
         MyBase.OnMouseWheel(e)
     End Sub
@@ -260,7 +260,7 @@ Friend Class DataGridViewComboBoxEditingControl
     Const WM_KEYDOWN As Integer = &H100
     Const WM_KEYUP As Integer = &H101
 
-    Public Overridable Overloads Function PreProcessMessage(ByRef msg As Message) As Boolean
+    Public Overrides Function PreProcessMessage(ByRef msg As Message) As Boolean
         ' The low bits of WParam hold the virtual-key code; masking with KeyCode drops any
         ' higher bits.
         Dim key As Keys = CType(msg.WParam.ToInt32 And CInt(Keys.KeyCode), Keys)

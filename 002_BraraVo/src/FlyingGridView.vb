@@ -12,6 +12,7 @@ Public Class FlyingGridView
         sm.Items.Add(item)
         item = New ToolStripMenuItem
         item.Text = "复制"
+        AddHandler item.Click, AddressOf CopyCells
         sm.Items.Add(item)
     End Sub
 
@@ -31,10 +32,26 @@ Public Class FlyingGridView
         End If
     End Sub
 
+    Private Sub CopyCells(ByVal s As Object, ByVal e As EventArgs)
+        ' Copies the selected cells to the clipboard as the grid formats them.
+        If GetCellCount(DataGridViewElementStates.Selected) > 0 Then Clipboard.SetDataObject(GetClipboardContent())
+    End Sub
+
+    Protected Overrides Sub OnMouseClick(ByVal e As MouseEventArgs)
+        MyBase.OnMouseClick(e)
+        ' Mono raises no RowHeaderMouseClick: a click on a row header is handed on here.
+        Dim hit As HitTestInfo = HitTest(e.X, e.Y)
+        If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso hit.Type = DataGridViewHitTestType.RowHeader Then
+            Dim r As Rectangle = GetCellDisplayRectangle(-1, hit.RowIndex, False)
+            OnRowHeaderMouseClick(New DataGridViewCellMouseEventArgs(-1, hit.RowIndex, e.X - r.X, e.Y - r.Y, e))
+        End If
+    End Sub
+
     Protected Overrides Sub OnRowHeaderMouseClick(ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
         MyBase.OnRowHeaderMouseClick(e)
         If e.Button = MouseButtons.Right Then
-            sm.Show(PointToScreen(e.Location))
+            ' e.Location is relative to the header cell.
+            sm.Show(Me, GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, False).Location + New Size(e.Location))
         End If
         If e.Button = MouseButtons.Left Then
             ' A left click on a row header commits any pending edit.
