@@ -34,7 +34,7 @@ Public Class FlyingGridView
 
     Private Sub CopyCells(ByVal s As Object, ByVal e As EventArgs)
         ' Copies the selected cells to the clipboard as the grid formats them.
-        If GetCellCount(DataGridViewElementStates.Selected) > 0 Then Clipboard.SetDataObject(GetClipboardContent())
+        If SelectedCells.Count > 0 Then Clipboard.SetDataObject(GetClipboardContent())
     End Sub
 
     Protected Overrides Sub OnMouseClick(ByVal e As MouseEventArgs)
