@@ -38,6 +38,7 @@ Partial Class TestTaskPanel
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(565, 435)
+        Me.Controls.Add(Me.TaskPane1)
         Me.Name = "TestTaskPanel"
         Me.Text = "TestTaskPanel"
         Me.ResumeLayout(False)

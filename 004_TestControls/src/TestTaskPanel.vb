@@ -11,6 +11,8 @@ Public Class TestTaskPanel
         taskPanel1.Width = 150
         taskPanel1.Height = 400
         Me.Controls.Add(taskPanel1)
+        ' Over the left-docked TaskPane1, which would otherwise cover it.
+        taskPanel1.BringToFront()
 
         Dim tTaskFrame1 As New TaskFrame
         tTaskFrame1.Text = "测试"
