@@ -34,5 +34,6 @@ Public Class TestCalendar
         Me.dc.Appointments(0).ProgressColor = Color.Red
         Me.dc.Appointments(0).BusyColor = Color.Blue
         Me.dc.Resources.Add(New Resource("王小明"))
+        Me.dc.FirstDate = CDate("2005-7-15")
     End Sub
 End Class

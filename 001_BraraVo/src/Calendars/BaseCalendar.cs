@@ -771,6 +771,21 @@ namespace BraraVo.Calendars
                             x = textRt.Right;
                             break;
                         }
+                        case ImageHAlign.Below:
+                        {
+                            x = textRt.Left + ((textRt.Width - width) / 2);
+                            textRt.Height -= this.ImageList.ImageSize.Height;
+                            y = textRt.Bottom;
+                            break;
+                        }
+                        case ImageHAlign.Center:
+                        {
+                            x = textRt.Left + ((textRt.Width - width) / 2);
+                            y = textRt.Top;
+                            textRt.Y += this.ImageList.ImageSize.Height;
+                            textRt.Height -= this.ImageList.ImageSize.Height;
+                            break;
+                        }
                         default:
                         {
                             throw new InvalidOperationException();
@@ -845,6 +860,13 @@ namespace BraraVo.Calendars
                     {
                         rt.Height -= height;
                         location = new Point(rt.Left, rt.Bottom);
+                        break;
+                    }
+                    case ImageTextAlign.HorizontalCenterAndTop:
+                    {
+                        location.X += Math.Max(0, (rt.Width - (width * imageIndexies.Length)) / 2);
+                        rt.Y += height;
+                        rt.Height -= height;
                         break;
                     }
                 }

@@ -977,7 +977,7 @@ namespace BraraVo.Calendars
             if (rt2 != Rectangle.Empty)
             {
               Rectangle rt3 = this.GetHourRectangle(ts2 + FirstHourOfDay, false, true);
-              if (rt2 != Rectangle.Empty)
+              if (rt3 != Rectangle.Empty)
               {
                 rt1 = this.getColumnsRectangle(wr, rs, rs + 1);
                 int wd = rt1.Width / Math.Max(this.itemsHours[ind].Count, 1);
@@ -2029,7 +2029,7 @@ namespace BraraVo.Calendars
           while (GetColumn(date, 0) < VisibleColumns)
           {
             Rectangle rt1 = getDayRectangle(rt, date);
-            if (rt1.Left > rt1.Right)
+            if (rt1.Left > rt.Right)
               return;
             args.date = date;
             args.UserPaint = false;

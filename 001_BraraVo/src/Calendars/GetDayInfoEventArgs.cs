@@ -69,7 +69,7 @@ namespace BraraVo.Calendars
 			workHourBegin=cal.WorkHourBegin;
 			workHourEnd=cal.WorkHourEnd;
 
-			if (cal.HoursResolution>=HoursResolution.Hour)
+			if (cal.HoursResolution>=HoursResolutions.One)
 				switch(cal.FreeDay)
 				{
 					case FreeDays.Sunday:

@@ -157,7 +157,7 @@ namespace BraraVo.Calendars
         [Description("Gets or sets the image list index value of the image displayed on an resource rectangle.")]
         [Category("Data")]
         [Editor(typeof(ImageIndexEditor), typeof(UITypeEditor))]
-        [TypeConverter(typeof(BraraVo.Forms.Design.ImageIndexConverter))]
+        [TypeConverter(typeof(ImageIndexConverter))]
         public int ImageIndex
         {
             get { return item.ImageIndex; }

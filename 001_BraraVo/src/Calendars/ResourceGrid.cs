@@ -6,7 +6,6 @@ using System.Drawing.Design;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using BraraVo.Calendars.Design;
-using BraraVo.Drawing;
 using BraraVo.Forms;
 
 namespace BraraVo.Calendars
@@ -841,6 +840,19 @@ namespace BraraVo.Calendars
                                                 x = r.Right;
                                                 break;
 
+                                            case ImageHAlign.Below:
+                                                x = r.Left + (r.Width - w) / 2;
+                                                r.Height -= ImageList.ImageSize.Height;
+                                                yy = r.Bottom;
+                                                break;
+
+                                            case ImageHAlign.Center:
+                                                x = r.Left + (r.Width - w) / 2;
+                                                yy = r.Top;
+                                                r.Y += ImageList.ImageSize.Height;
+                                                r.Height -= ImageList.ImageSize.Height;
+                                                break;
+
                                             default:
                                                 throw new InvalidOperationException();
                                         }
@@ -1192,9 +1204,11 @@ namespace BraraVo.Calendars
                 {
                     string caption = "";
 
-                    if(columnIndex < resource.SubItems.Count && noFittedRes.Contains(GetNoFitIndex(resourceIndex, columnIndex)))
+                    int dataIndex = Columns[columnIndex].DataIndex;
+
+                    if(dataIndex < resource.SubItems.Count && noFittedRes.Contains(GetNoFitIndex(resourceIndex, columnIndex)))
                     {
-                        caption = resource.SubItems[columnIndex].Text;
+                        caption = resource.SubItems[dataIndex].Text;
                     }
 
                     Rectangle rect = GetResourceRectangle(resourceIndex);

@@ -91,7 +91,12 @@ public enum FreeDays
 	/// <summary>
 	/// Saturday and Sunday are displayed as free days
 	/// </summary>
-	Weekend
+	Weekend,
+
+	/// <summary>
+	/// both Saturday and Sunday are displayed as free days (same as Weekend)
+	/// </summary>
+	Both = Weekend
 }
 
 #endregion
@@ -118,7 +123,17 @@ public enum FirstDayOfWeek
 	/// the first column will contain Monday
 	/// <see cref="EventCalendar.FirstDayOfWeek"/>
 	/// </summary>
-	FirstMonday = 2
+	FirstMonday = 2,
+
+	/// <summary>
+	/// the setting of the locale: no week numbers are displayed (same as Hidden)
+	/// </summary>
+	LocaleSetting = Hidden,
+
+	/// <summary>
+	/// the weeks are counted from the first of January
+	/// </summary>
+	JanuaryFirst = 3
 }
 #endregion
 
@@ -170,6 +185,7 @@ public enum HoursResolutions
 	Two,
 	One,
 	Half,
+	Minutes30 = Half,
 	TwentyMinutes,
 	Quart,
 	TenMinutes,
@@ -467,6 +483,9 @@ public enum AppTerminator
 	/// <summary>Regular terminator</summary>
 	Standard = 0,
 
+	/// <summary>Regular terminator (same as Standard)</summary>
+	Normal = Standard,
+
 	/// <summary>A round shaped terminator</summary>
 	Round = 1,
 
@@ -588,7 +607,12 @@ public enum ImageTextAlign
 	/// <summary>
 	/// the text is displayed on the bottom of the image
 	/// </summary>
-	Bottom
+	Bottom,
+
+	/// <summary>
+	/// the images are centered horizontally above the text
+	/// </summary>
+	HorizontalCenterAndTop
 }
 #endregion
 #region BraraVo.Calendars.ImageHAlign
@@ -605,7 +629,17 @@ public enum ImageHAlign
 	/// <summary>
 	/// right image alignment
 	/// </summary>
-	Right
+	Right,
+
+	/// <summary>
+	/// the image is centered horizontally below the text
+	/// </summary>
+	Below,
+
+	/// <summary>
+	/// the image is centered horizontally above the text
+	/// </summary>
+	Center
 }
 #endregion
 
