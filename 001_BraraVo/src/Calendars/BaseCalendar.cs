@@ -1312,6 +1312,10 @@ namespace BraraVo.Calendars
                     {
                         this.editAppointment.Text = args.Control.Text;
                     }
+                    if (args.Control.Focused)
+                    {
+                        base.Focus();
+                    }
                     base.Controls.Remove(args.Control);
                     args.Control.Dispose();
                 }
