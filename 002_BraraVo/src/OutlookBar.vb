@@ -13,6 +13,8 @@ Public Class OutlookBar
     Private _ImageList As ImageList
     Private _SelectedCategory As OutlookBarCategory
     Private WithEvents _Categories As New ObservableCollection(Of OutlookBarCategory)
+    Private _Headers As New List(Of Button)
+    Private _Body As New FlowLayoutPanel
 
     Public Property AnimationSpeed() As Integer
         Get
@@ -49,30 +51,58 @@ Public Class OutlookBar
         End Get
     End Property
 
+    Public Sub New()
+        _Body.Dock = DockStyle.Fill
+        _Body.FlowDirection = FlowDirection.TopDown
+        _Body.WrapContents = False
+        _Body.AutoScroll = True
+        Controls.Add(_Body)
+    End Sub
+
+    ''' <summary>
+    ''' Makes a header for each category.
+    ''' </summary>
     Private Sub Categories_CollectionChanged(ByVal sender As Object, ByVal e As NotifyCollectionChangedEventArgs) Handles _Categories.CollectionChanged
+        For Each header As Button In _Headers
+            header.Dispose()
+        Next
+        _Headers.Clear()
+        For Each cate As OutlookBarCategory In _Categories
+            Dim header As New Button
+            header.Text = cate.Text
+            header.Tag = cate
+            header.Height = 25
+            AddHandler header.Click, AddressOf Header_Click
+            _Headers.Add(header)
+            Controls.Add(header)
+        Next
         ShowCategories()
     End Sub
 
     ''' <summary>
-    ''' Builds the headers and the selected category's buttons again.
+    ''' Puts the headers in place and shows the selected category's buttons.
     ''' </summary>
     Private Sub ShowCategories()
-        SuspendLayout()
-        Do While Controls.Count > 0
-            Controls(0).Dispose()
-        Loop
         Dim selected As OutlookBarCategory = _SelectedCategory
         If selected Is Nothing AndAlso _Categories.Count > 0 Then selected = _Categories(0)
         Dim index As Integer = _Categories.IndexOf(selected)
-
-        ' A docked control added later is placed first: the body fills what the headers leave,
-        ' headers up to the selected one stack from the top, the others from the bottom.
-        Dim body As New FlowLayoutPanel
-        body.Dock = DockStyle.Fill
-        body.FlowDirection = FlowDirection.TopDown
-        body.WrapContents = False
-        body.AutoScroll = True
-        Controls.Add(body)
+        SuspendLayout()
+        ' A docked control later in Controls is placed first: headers up to the selected one stack
+        ' from the top, the others from the bottom, and the body (first) fills what is left.
+        Dim pos As Integer = 1
+        For i As Integer = index To 0 Step -1
+            _Headers(i).Dock = DockStyle.Top
+            Controls.SetChildIndex(_Headers(i), pos)
+            pos += 1
+        Next
+        For i As Integer = index + 1 To _Headers.Count - 1
+            _Headers(i).Dock = DockStyle.Bottom
+            Controls.SetChildIndex(_Headers(i), pos)
+            pos += 1
+        Next
+        Do While _Body.Controls.Count > 0
+            _Body.Controls(0).Dispose()
+        Loop
         If selected IsNot Nothing Then
             For Each b As OutlookBarButton In selected.Buttons
                 Dim item As New Label
@@ -82,27 +112,11 @@ Public Class OutlookBar
                 item.ImageAlign = ContentAlignment.TopCenter
                 item.TextAlign = ContentAlignment.BottomCenter
                 item.Size = New Size(Width - 8, 40)
-                body.Controls.Add(item)
+                _Body.Controls.Add(item)
             Next
         End If
-        For i As Integer = index To 0 Step -1
-            Controls.Add(NewHeader(_Categories(i), DockStyle.Top))
-        Next
-        For i As Integer = index + 1 To _Categories.Count - 1
-            Controls.Add(NewHeader(_Categories(i), DockStyle.Bottom))
-        Next
         ResumeLayout()
     End Sub
-
-    Private Function NewHeader(ByVal cate As OutlookBarCategory, ByVal dock As DockStyle) As Button
-        Dim header As New Button
-        header.Text = cate.Text
-        header.Tag = cate
-        header.Dock = dock
-        header.Height = 25
-        AddHandler header.Click, AddressOf Header_Click
-        Return header
-    End Function
 
     Private Sub Header_Click(ByVal sender As Object, ByVal e As EventArgs)
         SelectedCategory = CType(CType(sender, Button).Tag, OutlookBarCategory)
