@@ -135,7 +135,18 @@ Public Class DrawArea
             ' has run.
             tools(_activeTool).OnMouseDown(Me, e)
         ElseIf e.Button = Windows.Forms.MouseButtons.Right Then
-
+            ' The context menu acts on the selected object, so the topmost object under the
+            ' pointer is selected first, as a left click would.
+            Dim p As New PointF(UnitConvert.PixelToMM(e.X), UnitConvert.PixelToMM(e.Y))
+            For i As Integer = 0 To _graphicsList.Count - 1
+                If _graphicsList(i).HitTest(p) >= 0 Then
+                    _graphicsList.UnselectAll()
+                    _graphicsList(i).Selected = True
+                    RaiseSelectedItemEvent(_graphicsList(i))
+                    Refresh()
+                    Exit For
+                End If
+            Next
         End If
     End Sub
     Private Sub DrawArea_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove

@@ -212,7 +212,11 @@ Public Class MelleLio
         _PrintDocument.Print()
     End Sub
     Public Sub RefreshReport()
-
+        ' Counts pages from the first again and renders the preview anew from the current report
+        ' objects and data.
+        CurrentPage = 0
+        HasCalPages = False
+        InvalidatePreview()
     End Sub
     Private Sub PrintPage(ByVal s As Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
         ' With no items, the page is left blank and no further pages are requested.

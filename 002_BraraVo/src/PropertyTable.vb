@@ -115,12 +115,21 @@ Public Class PropertyTable
         End If
     End Sub
 
-    Private Sub ColumnPropertyChanged()
-
+    ''' <summary>
+    ''' Writes the box that changed into the column selected in ColumnsLB. Only that box is
+    ''' written, so filling the boxes for a newly selected column leaves the column as it is.
+    ''' </summary>
+    Private Sub ColumnPropertyChanged(ByVal Box As TextBox)
+        If ColumnsLB.SelectedIndex < 0 Then Exit Sub
+        Dim C As ReportObjects.TableColumn = Me.Table.Columns(ColumnsLB.SelectedIndex)
+        If Box Is HeadTextTB Then C.HeadText = Box.Text
+        If Box Is HeadGroupNameTB Then C.HeadGroupName = Box.Text
+        ' A width is taken once the box holds a number.
+        If Box Is ColumnWidthTB AndAlso IsNumeric(Box.Text) Then C.Width = CInt(Box.Text)
     End Sub
 
     Private Sub TextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles HeadTextTB.TextChanged, HeadGroupNameTB.TextChanged, ColumnWidthTB.TextChanged
-
+        ColumnPropertyChanged(CType(sender, TextBox))
     End Sub
 End Class

@@ -353,7 +353,7 @@ Public Class ReportDesigner
         Dim MI As ToolStripMenuItem = CType(s, ToolStripMenuItem)
         Dim Text As ReportObjects.Text = CType(TV.SelectedNode.Tag, ReportObjects.Text)
         Text.Content = CStr(MI.Tag)
-        Text.Type = TextType.字段
+        Text.Type = TextType.表格数据
     End Sub
 
     ''' <summary>
@@ -477,7 +477,24 @@ Public Class ReportDesigner
             Dim I As PropertyTable = New PropertyTable
             I.Table = CType(CType(MI.Tag, Table).Clone, Table)
             If I.ShowDialog = DialogResult.OK Then
-
+                ' The dialog edited a copy; its values go back into the report's own table and
+                ' columns, which the tree nodes hold. CSng throws if a box holds no number.
+                Dim T As Table = CType(MI.Tag, Table)
+                T.Name = I.NameTB.Text
+                T.MapName = I.MapCBX.Text
+                T.Width = CSng(I.WidthTB.Text)
+                T.Height = CSng(I.HeightTB.Text)
+                T.HeadHeight = CSng(I.HeadHeightTB.Text)
+                T.RowHeight = CSng(I.RowHeightTB.Text)
+                T.BorderWidth = CSng(I.BorderWidthTB.Text)
+                T.BorderColor = I.BorderColorTB.BackColor
+                T.AutoFillBlankRow = I.AllowFillBlankRowCB.Checked
+                For c As Integer = 0 To T.Columns.Count - 1
+                    T.Columns(c).HeadText = I.Table.Columns(c).HeadText
+                    T.Columns(c).HeadGroupName = I.Table.Columns(c).HeadGroupName
+                    T.Columns(c).Width = I.Table.Columns(c).Width
+                Next
+                DA.Refresh()
             End If
         End If
 

@@ -69,7 +69,8 @@ Public Class ReportForm
     End Sub
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
-        Me.FR.StartPage -= 1
+        ' StartPage takes no value below zero, so the first page stays where it is.
+        If Me.FR.StartPage > 0 Then Me.FR.StartPage -= 1
     End Sub
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click

@@ -8,7 +8,6 @@ Namespace ReportObjects
         文本
         参数
         表格数据
-        字段
     End Enum
 
     ''' <summary>How a group's stat column sums up its rows.</summary>

@@ -864,8 +864,42 @@ Namespace ReportObjects
 
         Friend Function CalTablePages(ByVal g As Graphics) As Integer
             '计算表格占用页数
+            ' Lays the rows out as Draw does, without drawing: each page starts below the header
+            ' and a row that does not fit opens the next page; group headings and footers take
+            ' one RowHeight each. Example: Height 240, header 8 and rows 6 high give 38 rows a
+            ' page, so 61 rows take 2 pages.
+            If Columns.Count = 0 Then Return 1
+            If _Report.DataSource.Tables(_MapName) Is Nothing Then Return 1
 
-            Return 1
+            Dim head As Single = _HeadHeight
+            For Each c As TableColumn In Columns
+                If c.HeadGroupName <> "" Then head = _HeadHeight * 2
+            Next
+            Dim ds As New DataView(_Report.DataSource.Tables(_MapName))
+            For i As Integer = 0 To RowGroups.Count - 1
+                ds.Sort &= IIf(i = 0, "", ",") & RowGroups(i).MapName & " " & RowGroups(i).Sort
+            Next
+            Dim sf As New StringFormat
+            Dim pages As Integer = 1
+            Dim y As Single = head
+            For row As Integer = 0 To ds.Count - 1
+                Dim h As Single = _RowHeight
+                For Each c As TableColumn In Columns
+                    If c.RowLineWrap Then h = Math.Max(h, g.MeasureString(ds(row)(c.MapName), _TextFont, c.Width, sf).Height)
+                Next
+                ' Without groups Draw tests the row's own height, with groups RowHeight.
+                If y + If(RowGroups.Count = 0, h, _RowHeight) > _rectangle.Height Then pages += 1 : y = head
+                For i As Integer = 0 To RowGroups.Count - 1
+                    If row = 0 Then
+                        y += _RowHeight
+                    ElseIf ds(row)(RowGroups(i).MapName) <> ds(row - 1)(RowGroups(i).MapName) Then
+                        y += _RowHeight * 2
+                    End If
+                    If row = ds.Count - 1 Then y += _RowHeight
+                Next
+                y += h
+            Next
+            Return pages
         End Function
 
         ''' <summary>
