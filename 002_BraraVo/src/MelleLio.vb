@@ -64,6 +64,11 @@ Public Class MelleLio
     Public Sub New()
         MyBase.New()
         AddHandler _PrintDocument.PrintPage, AddressOf PrintPage
+        ' Mono's preview leaves its own controller on the document, so that printing and the
+        ' preview dialogs would draw into it. As on the .NET Framework, the document gets its
+        ' first controller back once a run is over (posted, as the run still ends through it).
+        Dim Controller As System.Drawing.Printing.PrintController = _PrintDocument.PrintController
+        AddHandler _PrintDocument.EndPrint, Sub() If IsHandleCreated Then BeginInvoke(New MethodInvoker(Sub() _PrintDocument.PrintController = Controller))
         ' Setting Document makes the preview render through the same PrintPage handler used for
         ' printing.
         Me.Document = _PrintDocument

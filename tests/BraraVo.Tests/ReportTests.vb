@@ -49,6 +49,7 @@ Public Class ReportTests
         D = New ReportDesigner
         D.Report = R
         D.Show()
+        Settle()
         Return D
     End Function
 
@@ -117,6 +118,21 @@ Public Class ReportTests
         t.Dispose()
         If err IsNot Nothing Then Throw err
     End Sub
+
+    ''' <summary>Lets the form paint, so its preview renders as it does on screen.</summary>
+    Private Shared Sub Settle()
+        For i As Integer = 1 To 10
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Next
+    End Sub
+
+    ''' <summary>The page count a preview shows: StartPage stops at its last page.</summary>
+    Private Shared Function PreviewPages(ByVal c As PrintPreviewControl) As Integer
+        Settle()
+        c.StartPage = 99
+        Return c.StartPage + 1
+    End Function
 
     Private Shared Function Mm(ByVal pixel As Integer) As Single
         Return UnitConvert.PixelToMM(pixel)
@@ -207,6 +223,7 @@ Public Class ReportTests
     <Fact>
     Public Sub PrintWritesAPdfOfTheReportPages()
         Dim dir As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        Settle()
         Dim start As Date = Date.Now.AddSeconds(-1)
         F.Button7.PerformClick()
         Dim pdf As FileInfo = Nothing
@@ -232,7 +249,12 @@ Public Class ReportTests
 
     <Fact>
     Public Sub PreviewDialogShowsTheReportsDocument()
-        OnDialog(Sub() F.Button9.PerformClick(), Sub(dlg) Assert.Same(R.Document, CType(dlg, PrintPreviewDialog).Document))
+        Settle()
+        OnDialog(Sub() F.Button9.PerformClick(),
+                 Sub(dlg)
+                     Assert.Same(R.Document, CType(dlg, PrintPreviewDialog).Document)
+                     Assert.Equal(2, PreviewPages(CType(dlg, PrintPreviewDialog).PrintPreviewControl))
+                 End Sub)
     End Sub
 
     <Fact>
@@ -449,7 +471,7 @@ Public Class ReportTests
     <Fact>
     Public Sub PreviewShowsTheReportsDocument()
         Designer()
-        OnDialog(Sub() D.ToolStripButton7.PerformClick(), Sub(dlg) Assert.Same(R.Document, CType(dlg, PrintPreviewDialog).Document))
+        OnDialog(Sub() D.ToolStripButton7.PerformClick(), Sub(dlg) Assert.Equal(2, PreviewPages(CType(dlg, PrintPreviewDialog).PrintPreviewControl)))
     End Sub
 
     <Fact>
