@@ -263,6 +263,8 @@ Public Class ReportTests
                  Sub(dlg)
                      Dim rd As ReportDesigner = CType(dlg, ReportDesigner)
                      Assert.Same(R, rd.Report)
+                     Assert.Equal(6, rd.ImageList1.Images.Count)
+                     Assert.NotNull(rd.ToolStripMenuItem6.Image)
                      Assert.Equal(2, rd.TV.Nodes(0).Nodes.Count)
                  End Sub)
     End Sub
