@@ -8,7 +8,8 @@ Namespace ReportObjects
         文本
         参数
         表格数据
-        字段
+        ' The same "table.column" binding under the name the designer's 绑定表格字段 once used.
+        字段 = 表格数据
     End Enum
 
     ''' <summary>How a group's stat column sums up its rows.</summary>
