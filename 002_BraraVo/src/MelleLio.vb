@@ -64,6 +64,8 @@ Public Class MelleLio
     Public Sub New()
         MyBase.New()
         AddHandler _PrintDocument.PrintPage, AddressOf PrintPage
+        ' Every print or preview run counts its pages from the first.
+        AddHandler _PrintDocument.BeginPrint, Sub() CurrentPage = 0
         ' Mono's preview leaves its own controller on the document, so that printing and the
         ' preview dialogs would draw into it. As on the .NET Framework, the document gets its
         ' first controller back once a run is over (posted, as the run still ends through it).
@@ -238,6 +240,9 @@ Public Class MelleLio
 
         Dim hasprintinfo As Boolean = False
         For Each reportobject As ReportObject In ReportObjects
+            ' A table is drawn on its own pages only, so one that has ended does not start over
+            ' on the pages of a longer table.
+            If reportobject.GetType Is GetType(ReportObjects.Table) AndAlso CurrentPage >= CType(reportobject, ReportObjects.Table).CalTablePages(g) Then Continue For
             ' Printing continues while any item reports more to draw.
             hasprintinfo = reportobject.Draw(g)
             If hasprintinfo = True Then

@@ -127,8 +127,9 @@ Public Class ReportDesigner
             For Each i As TreeNode In onode.Nodes
                 ' The flag is set before SelectedNode because assigning it raises AfterSelect at
                 ' once. The handler then sees the flag and leaves the drawing area's own selection
-                ' alone instead of clearing it and selecting again.
-                If i.Tag Is Item Then IsDrawAreaActiveSelected = True : TV.SelectedNode = i : Exit For
+                ' alone instead of clearing it and selecting again. A node that is already
+                ' selected raises no AfterSelect, so the flag is set only for a new node.
+                If i.Tag Is Item Then IsDrawAreaActiveSelected = TV.SelectedNode IsNot i : TV.SelectedNode = i : Exit For
             Next
         End If
     End Sub
@@ -183,7 +184,8 @@ Public Class ReportDesigner
     ''' Types are matched exactly, so a subclass falls to the last branch.
     ''' </summary>
     Private Sub DeleteObject(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton5.Click
-        If TV.SelectedNode Is Nothing Then
+        ' The root's Tag is Nothing: it is no report object.
+        If TV.SelectedNode Is Nothing OrElse TV.SelectedNode.Tag Is Nothing Then
             提示信息StatusStripPanel.Text = "请先选择要删除的报表对象！"
         Else
             If TV.SelectedNode.Tag.GetType Is GetType(Table) Then

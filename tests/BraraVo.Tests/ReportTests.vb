@@ -134,6 +134,14 @@ Public Class ReportTests
         Return c.StartPage + 1
     End Function
 
+    ''' <summary>The pages a print run makes.</summary>
+    Private Function Printed() As Integer
+        Dim pc As New System.Drawing.Printing.PreviewPrintController
+        R.Document.PrintController = pc
+        R.Document.Print()
+        Return pc.GetPreviewPageInfo().Length
+    End Function
+
     Private Shared Function Mm(ByVal pixel As Integer) As Single
         Return UnitConvert.PixelToMM(pixel)
     End Function
@@ -198,26 +206,38 @@ Public Class ReportTests
     ''' </summary>
     <Fact>
     Public Sub PagesMatchThePagesPrinted()
-        Dim printed = Function() As Integer
-                          Dim pc As New System.Drawing.Printing.PreviewPrintController
-                          R.Document.PrintController = pc
-                          R.Document.Print()
-                          Return pc.GetPreviewPageInfo().Length
-                      End Function
-        Assert.Equal(2, printed())
+        Assert.Equal(2, Printed())
         Assert.Equal(2, R.Pages)
         Tbl.Columns(0).HeadGroupName = "人员"
         Tbl.RowGroups.Add(New TableRowGroup With {.MapName = "科目", .Sort = ""})
         Tbl.RowGroups.Add(New TableRowGroup With {.MapName = "学期", .Sort = ""})
-        Dim n As Integer = printed()
+        Dim n As Integer = Printed()
         Assert.Equal(n, R.Pages)
         Assert.True(n > 2)
         Tbl.RowGroups.Clear()
         Tbl.Columns(2).RowLineWrap = True
         Tbl.Columns(2).Width = 8
-        n = printed()
+        n = Printed()
         Assert.Equal(n, R.Pages)
         Assert.True(n > 2)
+    End Sub
+
+    ''' <summary>
+    ''' With a second, longer table a run makes the longer table's pages, each table's rows once;
+    ''' every run counts its pages from the first.
+    ''' </summary>
+    <Fact>
+    Public Sub TwoTablesPrintTheLongerTablesPages()
+        Dim e As XmlElement = New XmlDocument().CreateElement("Table")
+        Tbl.OutputStyle(e)
+        Dim t2 As New Table
+        t2.InputStyle(e)
+        t2.Height = 30
+        R.ReportObjects.Add(t2)
+        Assert.Equal(21, Printed())
+        Assert.Equal(21, R.Pages)
+        t2.Height = 500
+        Assert.Equal(2, Printed())
     End Sub
 
     <Fact>
@@ -310,6 +330,29 @@ Public Class ReportTests
         Assert.Equal(Mm(x - 100), Txt.GetHandle(5).X, 3)
         Assert.Equal(Mm(y + 40), Txt.GetHandle(5).Y, 3)
         Assert.Equal(20 + Mm(20), Txt.GetHandle(1).X, 3)
+    End Sub
+
+    ''' <summary>A click where a new text box lies over the table picks the text box, on top.</summary>
+    <Fact>
+    Public Sub ClickPicksTheObjectOnTop()
+        Designer()
+        D.ToolStripMenuItem6.PerformClick()
+        Drag(100, 400, 200, 440)
+        Dim t As Text = CType(R.ReportObjects(0), Text)
+        Drag(150, 420, 170, 420)
+        Assert.True(t.Selected And Not Tbl.Selected)
+        Assert.Equal(Mm(120), t.GetHandle(1).X, 3)
+    End Sub
+
+    ''' <summary>After a drag of the object already selected, a pick in the tree selects on the page.</summary>
+    <Fact>
+    Public Sub TreePickAfterDraggingTheSelectedObject()
+        Designer()
+        Dim x As Integer = UnitConvert.MMToPixel(30), y As Integer = UnitConvert.MMToPixel(15)
+        Drag(x, y, x + 20, y)
+        Drag(x + 20, y, x + 40, y)
+        D.TV.SelectedNode = Node(Tbl)
+        Assert.True(Tbl.Selected And Not Txt.Selected)
     End Sub
 
     <Fact>
@@ -460,6 +503,10 @@ Public Class ReportTests
         D.ToolStripButton5.PerformClick()
         Assert.Equal(1, R.ReportObjects.Count)
         Assert.Equal(1, D.TV.Nodes(0).Nodes.Count)
+        D.TV.SelectedNode = D.TV.Nodes(0)
+        D.ToolStripButton5.PerformClick()
+        Assert.Equal(1, R.ReportObjects.Count)
+        Assert.Equal("请先选择要删除的报表对象！", D.提示信息StatusStripPanel.Text)
     End Sub
 
     <Fact>

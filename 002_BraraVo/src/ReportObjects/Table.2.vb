@@ -930,12 +930,13 @@ Namespace ReportObjects
                 ' See if we've hit an object.
                 Dim num_objects As Integer = drawArea.GraphicsList.Count
                 Dim hit_object As ReportObject = Nothing
-                ' There is no Exit For, so when objects overlap, the one with the highest index in
-                ' GraphicsList is hit.
+                ' DesignDraw paints index 0 last, so when objects overlap, the first hit is the one
+                ' on top.
                 For select_num As Integer = 0 To num_objects - 1
                     If drawArea.GraphicsList(select_num).HitTest(mousePoint) = 0 Then
                         ' We found a hit.
                         hit_object = drawArea.GraphicsList(select_num)
+                        Exit For
                     End If
                 Next select_num
 
