@@ -1,3 +1,5 @@
+Imports System.ComponentModel
+
 ''' <summary>
 ''' A text box (TextBox1) with a drop button. The list itself belongs to the host: the button
 ''' raises DroppedDown, the host shows its choices and calls OnSelectedItem when one is taken.
@@ -25,6 +27,17 @@ Public Class DropDownList
         Controls.Add(Button1)
         Height = TextBox1.Height
     End Sub
+
+    ''' <summary>The value: TextBox1's text, typed or set by the host.</summary>
+    <Browsable(True), EditorBrowsable(EditorBrowsableState.Always), DesignerSerializationVisibility(DesignerSerializationVisibility.Visible), DefaultValue("")> _
+    Public Overrides Property Text() As String
+        Get
+            Return TextBox1.Text
+        End Get
+        Set(ByVal value As String)
+            TextBox1.Text = value
+        End Set
+    End Property
 
     Private _AllowDroppedDown As Boolean = True
     ''' <summary>

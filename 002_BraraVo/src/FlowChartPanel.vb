@@ -136,7 +136,7 @@ Public Class FlowChartPanel
 
     ''' <summary>
     ''' Places the unplaced nodes of a row: the top row centred across the panel, children centred
-    ''' under their parent.
+    ''' under their parent; a node added later goes right of the placed nodes before it in its row.
     ''' </summary>
     Private Sub PlaceNodes(ByVal nodes As FlowChartNodeCollection, ByVal parent As FlowChartNode)
         Dim rowWidth As Integer = nodes.Count * (NodeWidth + NodeGap) - NodeGap
@@ -147,7 +147,7 @@ Public Class FlowChartPanel
         End If
         For Each node As FlowChartNode In nodes
             If node.Bounds.IsEmpty Then node.Bounds = New Rectangle(x, y, NodeWidth, NodeHeight)
-            x += NodeWidth + NodeGap
+            x = Math.Max(x, node.Bounds.Right) + NodeGap
             PlaceNodes(node.ChildNodes, node)
         Next
     End Sub

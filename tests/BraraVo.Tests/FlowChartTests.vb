@@ -122,4 +122,20 @@ Public Class FlowChartTests
             Assert.Equal(Rectangle.FromLTRB(b.X - 30, b.Y - 20, b.X, b.Y), kids(0).Bounds)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub LateNodesGoBesideThePlacedNodesOfTheirRow()
+        Dim root As FlowChartNode = Nothing, kids() As FlowChartNode = Nothing
+        Using f = ShownChart(root, kids)
+            Dim placed() As Rectangle = {root.Bounds, kids(0).Bounds, kids(1).Bounds}
+            Dim third As New FlowChartNode, top As New FlowChartNode
+            root.ChildNodes.Add(third)
+            f.fcp.FlowChartNodes.Add(top)
+            Paint(f.fcp)
+            Assert.Equal(placed, {root.Bounds, kids(0).Bounds, kids(1).Bounds})
+            Assert.Equal(kids(1).Bounds.Top, third.Bounds.Top)
+            Assert.False(kids.Any(Function(k) k.Bounds.IntersectsWith(third.Bounds)))
+            Assert.False(top.Bounds.IntersectsWith(root.Bounds))
+        End Using
+    End Sub
 End Class

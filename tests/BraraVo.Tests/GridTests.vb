@@ -236,4 +236,23 @@ Public Class GridTests
             Assert.False(tr.Dropped)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub DropDownTextIsTheValueInTextBox1()
+        Using f As New TestControls.GridForm
+            f.Show()
+            ' What is typed is read as Text; a drop-tree host sets its pick as Text.
+            Fire(f.DropDownList1, "OnKeyPress", New KeyPressEventArgs("h"c))
+            Assert.Equal("h", f.DropDownList1.Text)
+            Dim dt As New DataGridViewDropTreeColumn
+            f.fgv.Columns.Add(dt)
+            AddHandler dt.OnDroppedDown, Sub(s)
+                                             s.Text = "研发部"
+                                             s.OnSelectedItem()
+                                         End Sub
+            CType(Edit(f.fgv, 4, 0), DropDownTreeList).Button1.PerformClick()
+            Assert.True(f.fgv.EndEdit())
+            Assert.Equal("研发部", f.fgv(4, 0).Value)
+        End Using
+    End Sub
 End Class
