@@ -1,5 +1,3 @@
-Imports System.ComponentModel
-
 ''' <summary>
 ''' A text box (TextBox1) with a drop button. The list itself belongs to the host: the button
 ''' raises DroppedDown, the host shows its choices and calls OnSelectedItem when one is taken.
@@ -29,7 +27,6 @@ Public Class DropDownList
     End Sub
 
     ''' <summary>The value: TextBox1's text, typed or set by the host.</summary>
-    <Browsable(True), EditorBrowsable(EditorBrowsableState.Always), DesignerSerializationVisibility(DesignerSerializationVisibility.Visible), DefaultValue("")> _
     Public Overrides Property Text() As String
         Get
             Return TextBox1.Text

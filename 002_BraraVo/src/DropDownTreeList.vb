@@ -1,5 +1,3 @@
-Imports System.ComponentModel
-
 ''' <summary>
 ''' A text box (TextBox1) with a drop button for a tree the host shows: the button raises
 ''' DroppedDown, the host calls OnSelectedItem when a node is taken. Delete in the text box clears
@@ -29,7 +27,6 @@ Public Class DropDownTreeList
     End Sub
 
     ''' <summary>The value: TextBox1's text, typed or set by the host.</summary>
-    <Browsable(True), EditorBrowsable(EditorBrowsableState.Always), DesignerSerializationVisibility(DesignerSerializationVisibility.Visible), DefaultValue("")> _
     Public Overrides Property Text() As String
         Get
             Return TextBox1.Text
