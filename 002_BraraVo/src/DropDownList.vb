@@ -26,6 +26,16 @@ Public Class DropDownList
         Height = TextBox1.Height
     End Sub
 
+    ''' <summary>The value: TextBox1's text, typed or set by the host.</summary>
+    Public Overrides Property Text() As String
+        Get
+            Return TextBox1.Text
+        End Get
+        Set(ByVal value As String)
+            TextBox1.Text = value
+        End Set
+    End Property
+
     Private _AllowDroppedDown As Boolean = True
     ''' <summary>
     ''' While False, opening the list does nothing.

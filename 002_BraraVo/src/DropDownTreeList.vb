@@ -26,6 +26,16 @@ Public Class DropDownTreeList
         Height = TextBox1.Height
     End Sub
 
+    ''' <summary>The value: TextBox1's text, typed or set by the host.</summary>
+    Public Overrides Property Text() As String
+        Get
+            Return TextBox1.Text
+        End Get
+        Set(ByVal value As String)
+            TextBox1.Text = value
+        End Set
+    End Property
+
     Private _Dropped As Boolean = False
     ''' <summary>
     ''' Setting True opens the tree (raises DroppedDown).
