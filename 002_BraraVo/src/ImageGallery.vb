@@ -37,9 +37,8 @@ Public Class ImageGallery
             pic.BorderStyle = BorderStyle.FixedSingle
             pic.Load(img.ImageUrl)
             pic.SizeMode = PictureBoxSizeMode.Zoom
-            ToolTip1.SetToolTip(pic, img.Name)
-            ' The box is handed to ProgressChanged, which adds it to the panel, rather than being
-            ' added here on the worker thread.
+            ' The box is handed to ProgressChanged, which adds it to the panel and sets its tooltip,
+            ' rather than this being done here on the worker thread.
             BackWorker.ReportProgress(i + 1, pic)
         Next
     End Sub
@@ -48,6 +47,7 @@ Public Class ImageGallery
         LoadBar.Value = e.ProgressPercentage
         Dim pic As PictureBox = CType(e.UserState, PictureBox)
         ImagePanel.Controls.Add(pic)
+        ToolTip1.SetToolTip(pic, CType(pic.Tag, DBImage).Name)
         AddHandler pic.Click, AddressOf ImgClick
     End Sub
     ''' <summary>
@@ -55,6 +55,8 @@ Public Class ImageGallery
     ''' </summary>
     Private Sub BackWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackWorker.RunWorkerCompleted
         LoadBar.Visible = False
+        ' An image that fails to load ends the loading; its error is shown in the status bar.
+        If e.Error IsNot Nothing Then Info.Text = e.Error.Message
     End Sub
     ''' <summary>
     ''' 选择图片
@@ -156,6 +158,7 @@ Public Class ImageGallery
             Dim img As DBImage = CType(pic.Tag, DBImage)
             If img.ID = ImageID Then
                 ImagePanel.Controls.Remove(pic)
+                pic.Dispose()
                 ' Return right after Remove, so the loop never indexes past the shortened
                 ' collection.
                 Return

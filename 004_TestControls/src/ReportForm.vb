@@ -91,6 +91,7 @@ Public Class ReportForm
         Dim d As New PrintPreviewDialog
         d.Document = Me.FR.Document
         d.ShowDialog()
+        d.Dispose()
     End Sub
 
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
@@ -98,5 +99,6 @@ Public Class ReportForm
         d.Report = Me.FR
         d.StartPosition = FormStartPosition.CenterParent
         d.ShowDialog()
+        d.Dispose()
     End Sub
 End Class

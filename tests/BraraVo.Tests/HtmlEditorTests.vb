@@ -150,6 +150,19 @@ Public Class HtmlEditorTests
     End Sub
 
     <Fact>
+    Public Sub GalleryTellsWhyAPictureDidNotLoad()
+        Using f As TestControls.TestHTMLEditor = NewForm()
+            f.MshtmlEditor1.DBImageList.Insert(1, New DBImage(9, "无", "/tmp/无此图.png", "8*6", 100))
+            Click(f.MshtmlEditor1.ToolStripButton8)
+            Dim g As ImageGallery = f.MshtmlEditor1._imgGallery
+            WaitFor(Function() Not g.BackWorker.IsBusy AndAlso g.Info.Text <> "提示信息")
+            Assert.Contains("无此图.png", g.Info.Text)
+            Assert.Equal(1, g.ImagePanel.Controls.Count)
+            g.Dispose()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GalleryUploadAndDeleteRaiseEditorEvents()
         Using f As TestControls.TestHTMLEditor = NewForm()
             Dim uploaded As New List(Of String)
