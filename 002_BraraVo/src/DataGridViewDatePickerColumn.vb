@@ -192,12 +192,12 @@ Friend Class DataGridViewDatePickerEditingControl
     ''' </summary>
     Protected Overrides Sub OnDropDown(ByVal eventargs As EventArgs)
         MyBase.OnDropDown(eventargs)
-        DroppedDown = True
+        _DroppedDown = True
     End Sub
 
     Protected Overrides Sub OnCloseUp(ByVal eventargs As EventArgs)
         MyBase.OnCloseUp(eventargs)
-        DroppedDown = False
+        _DroppedDown = False
     End Sub
 
     Public Sub ApplyCellStyleToEditingControl(ByVal dataGridViewCellStyle As DataGridViewCellStyle) Implements IDataGridViewEditingControl.ApplyCellStyleToEditingControl

@@ -103,21 +103,21 @@ Friend Class DataGridViewTextBoxEditingControl
 
         Select Case keyCode
             Case Keys.Left
-                ' With no selection and the caret at 0, the editor always takes Left. In every
-                ' other case it takes the key only when the grid does not want it.
+                ' With a selection or the caret past 0, the editor always takes Left. At 0 with no
+                ' selection it takes the key only when the grid does not want it.
                 If Me.SelectionLength <> 0 OrElse Me.SelectionStart <> 0 Then
-                    Return Not dataGridViewWantsInputKey
-                Else
                     Return True
+                Else
+                    Return Not dataGridViewWantsInputKey
                 End If
             Case Keys.Right
-                ' With no selection and the caret after the last character, the editor always
-                ' takes Right. In every other case it takes the key only when the grid does not
+                ' With a selection or the caret before the end of the text, the editor always takes
+                ' Right. At the end with no selection it takes the key only when the grid does not
                 ' want it.
                 If Me.SelectionLength <> 0 OrElse Me.SelectionStart <> Me.Text.Length Then
-                    Return Not dataGridViewWantsInputKey
-                Else
                     Return True
+                Else
+                    Return Not dataGridViewWantsInputKey
                 End If
             Case Keys.Return
                 ' The editor always keeps Enter rather than passing it to the grid.

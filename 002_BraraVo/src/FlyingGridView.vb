@@ -17,8 +17,9 @@ Public Class FlyingGridView
     End Sub
 
     Private Sub DeleteRow(ByVal s As Object, ByVal e As EventArgs)
-        ' Acts only when exactly one row is selected and users are allowed to delete rows.
-        If SelectedRows.Count <> 1 Then
+        ' Acts only when exactly one row is selected, it is not the uncommitted new row, and users
+        ' are allowed to delete rows.
+        If SelectedRows.Count <> 1 OrElse SelectedRows(0).IsNewRow Then
             Exit Sub
         End If
         If Not AllowUserToDeleteRows Then

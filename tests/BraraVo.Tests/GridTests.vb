@@ -238,6 +238,29 @@ Public Class GridTests
     End Sub
 
     <Fact>
+    Public Sub ArrowKeysMoveTheCaretInsideTheTextAndLeaveTheCellAtItsEdges()
+        Using f As New TestControls.GridForm
+            f.Show()
+            f.fgv.Columns.Add(New DataGridViewDropTreeColumn)
+            f.fgv.Rows.Add("1", "abcd", "男", "男", "abcd")
+            For Each col As Integer In {1, 4}
+                Dim ed As Control = Edit(f.fgv, col, 0)
+                Dim tb As TextBox = If(col = 1, CType(ed, TextBox), CType(ed, DropDownTreeList).TextBox1)
+                Dim wants As Func(Of Keys, Boolean) = Function(k) CType(ed, IDataGridViewEditingControl).EditingControlWantsInputKey(k, True)
+                ' Asked as the grid asks for an arrow it would use itself.
+                tb.Select(2, 0)
+                Assert.True(wants(Keys.Left))
+                Assert.True(wants(Keys.Right))
+                tb.Select(0, 0)
+                Assert.False(wants(Keys.Left))
+                tb.Select(4, 0)
+                Assert.False(wants(Keys.Right))
+                Assert.True(f.fgv.EndEdit())
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DropDownTextIsTheValueInTextBox1()
         Using f As New TestControls.GridForm
             f.Show()
