@@ -158,6 +158,44 @@ namespace Calendars.Tests
         }
 
         [Fact]
+        public void RemovingOrClearingResourcesKeepsFirstResourceInRange()
+        {
+            dc.Resources.Add(new Resource("李四"));
+            dc.FirstResource = 1;
+            dc.Resources.RemoveAt(1);
+            Assert.Equal(0, dc.FirstResource);
+
+            dc.Resources.Add(new Resource("李四"));
+            dc.FirstResource = 1;
+            dc.Resources.Clear();
+            Assert.Equal(0, dc.FirstResource);
+        }
+
+        [Fact]
+        public void AppointmentSelectedBeforeAddingAndCloneKeepsOwnImages()
+        {
+            var ap = new Appointment(new DateTime(2005, 7, 15, 13, 0, 0), new DateTime(2005, 7, 15, 14, 0, 0), false, "开会", 0);
+            ap.Selected = true;
+            dc.Appointments.Add(ap);
+            Assert.Same(ap, dc.Appointments.FirstSelected);
+
+            a1.AddImageIndex(1);
+            a1.AddImageIndex(2);
+            Appointment copy = a1.Clone();
+            copy.ImageIndex = 3;
+            Assert.Equal(new[] { 1, 2 }, a1.ImageIndexes);
+            Assert.Equal(new[] { 3, 2 }, copy.ImageIndexes);
+        }
+
+        [Fact]
+        public void DayStartAfterFirstHourShowsDayStart()
+        {
+            dc.FirstHourOfDay = new TimeSpan(8, 0, 0);
+            Assert.Equal(new TimeSpan(8, 0, 0), dc.FirstHour);
+            Assert.Equal(0, dc.vScroll.Value);
+        }
+
+        [Fact]
         public void ClickInSplitModeSplitsAppointment()
         {
             dc.SplitMode = true;

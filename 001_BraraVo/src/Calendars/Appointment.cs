@@ -571,7 +571,7 @@ namespace BraraVo.Calendars
 				{
 					selected=value;
 					change(false);
-					if(coll.calendar!=null)
+					if(coll!=null && coll.calendar!=null)
 						coll.calendar.OnSelectionChanged(new AppointmentEventArgs(this, AppointmentChangeReason.SelectionChanged));
 				}
 			}
@@ -672,6 +672,8 @@ namespace BraraVo.Calendars
 		{
 			Appointment res=(Appointment)MemberwiseClone();
 			res.coll=null;
+			if(imageIndexes!=null)
+				res.imageIndexes=(int[])imageIndexes.Clone();
 			return res;
 		}
 
@@ -781,7 +783,7 @@ namespace BraraVo.Calendars
 		/// </summary>
 		public void Edit()
 		{
-			if(coll.calendar==null)
+			if(coll==null || coll.calendar==null)
 				throw new InvalidOperationException();
 			coll.calendar.Appointments.UnselectAll();
 			Selected=true;
@@ -793,7 +795,7 @@ namespace BraraVo.Calendars
 		/// </summary>
 		public void EnsureVisible()
 		{
-			if(coll.calendar==null)
+			if(coll==null || coll.calendar==null)
 				throw new InvalidOperationException();
 			coll.calendar.EnsureVisible(dateStart, dateStop, ResourceIndex);
 		}

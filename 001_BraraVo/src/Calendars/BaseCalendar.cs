@@ -946,6 +946,8 @@ namespace BraraVo.Calendars
                 this.Resync(true);
                 graphics.Transform = transform;
                 graphics.Clip = clip;
+                transform.Dispose();
+                clip.Dispose();
             }
         }
 
@@ -2173,12 +2175,12 @@ namespace BraraVo.Calendars
                 {
                     this.UndoClone(calendar.Appointments);
                 }
-                DateTime dt = calendar.HitDateTimeTest(pt);
+                DateTime dt = calendar.HitDateTimeTest(point);
                 if (dt != DateTime.MinValue)
                 {
-                    this.Move(dt, calendar.recalcAllDayOnDrag(pt, this.Appointment));
+                    this.Move(dt, calendar.recalcAllDayOnDrag(point, this.Appointment));
                 }
-                int resourceIndex = calendar.HitResourceTest(pt);
+                int resourceIndex = calendar.HitResourceTest(point);
                 if ((calendar.Resources.Count != 0) && calendar.isValidResource(resourceIndex, false))
                 {
                     this.Move(resourceIndex);
@@ -2362,7 +2364,7 @@ namespace BraraVo.Calendars
                                 TimeSpan space = this.Appointment.DateBegin - previous.DateEnd;
                                 if (dt < (previous.DateBegin + step + space))
                                 {
-                                    dt = previous.DateBegin + step;
+                                    dt = (previous.DateBegin + step) + space;
                                 }
                                 if (this.calendar.GrowMode == GrowMode.ProjectWithSpaceIncreasable)
                                 {

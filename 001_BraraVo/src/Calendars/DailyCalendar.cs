@@ -1395,6 +1395,8 @@ namespace BraraVo.Calendars
         if (!stopEdit(false))
           return;
         firstHourOfDay = value;
+        if (FirstHour < value)
+          FirstHour = value;
         Resync(true);
         initScrollBars();
       }

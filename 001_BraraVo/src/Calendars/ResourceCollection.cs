@@ -101,7 +101,13 @@ namespace BraraVo.Calendars
 
             foreach (Resource r in List)
                 r.detach();
+		}
 
+		/// <summary>
+		/// Called after [clear].
+		/// </summary>
+		protected override void OnClearComplete()
+		{
             resync(true);
 		}
 
@@ -114,6 +120,15 @@ namespace BraraVo.Calendars
         {
             ((Resource)value).attach(this);
 			base.OnInsert (index, value);
+        }
+
+		/// <summary>
+		/// Called after [insert].
+		/// </summary>
+		/// <param name="index">The index.</param>
+		/// <param name="value">The value.</param>
+		protected override void OnInsertComplete(int index, Object value)
+        {
             resync(true);
         }
 
@@ -126,6 +141,15 @@ namespace BraraVo.Calendars
 		{
 			base.OnRemove (index, value);
             ((Resource)value).detach();
+        }
+
+		/// <summary>
+		/// Called after [remove].
+		/// </summary>
+		/// <param name="index">The index.</param>
+		/// <param name="value">The value.</param>
+		protected override void OnRemoveComplete(int index, Object value)
+        {
             resync(true);
         }
 
@@ -140,6 +164,16 @@ namespace BraraVo.Calendars
             base.OnSet (index, oldValue, newValue);
             ((Resource)oldValue).detach();
             ((Resource)newValue).attach(this);
+        }
+
+		/// <summary>
+		/// Called after [set].
+		/// </summary>
+		/// <param name="index">The index.</param>
+		/// <param name="oldValue">The old value.</param>
+		/// <param name="newValue">The new value.</param>
+		protected override void OnSetComplete(int index, Object oldValue, Object newValue)
+        {
             resync(true);
         }
 

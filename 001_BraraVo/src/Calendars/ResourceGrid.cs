@@ -1108,7 +1108,7 @@ namespace BraraVo.Calendars
             }
             else
             {
-                y -= headerHeight + 7;
+                y -= headerHeight + 7 - 1;
             }
 
             if(y < 0)
