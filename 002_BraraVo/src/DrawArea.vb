@@ -128,6 +128,7 @@ Public Class DrawArea
 
         VFont.Dispose()
         Brush.Dispose()
+        VPen.Dispose()
     End Sub
     Private Sub DrawArea_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Left Then

@@ -166,9 +166,9 @@ Public Class ReportDesigner
             TV.SelectedNode.Text = CStr(e.ChangedItem.Value)
         ElseIf e.ChangedItem.Label = "MapName" Then
             If TV.SelectedNode.Tag.GetType Is GetType(BraraVo.ReportObjects.TableColumn) Then
-                TV.SelectedNode.Text = CStr(e.ChangedItem.Value)
+                TV.SelectedNode.Text = "列：" & CStr(e.ChangedItem.Value)
             ElseIf TV.SelectedNode.Tag.GetType Is GetType(BraraVo.ReportObjects.TableRowGroup) Then
-                TV.SelectedNode.Text = CStr(e.ChangedItem.Value)
+                TV.SelectedNode.Text = "组：" & CStr(e.ChangedItem.Value)
             ElseIf TV.SelectedNode.Tag.GetType Is GetType(BraraVo.ReportObjects.TableRowGroupStatColumn) Then
                 TV.SelectedNode.Text = CStr(e.ChangedItem.Value)
             End If
@@ -190,6 +190,7 @@ Public Class ReportDesigner
         Else
             If TV.SelectedNode.Tag.GetType Is GetType(Table) Then
                 Report.ReportObjects.Remove(CType(TV.SelectedNode.Tag, ReportObject))
+                PG.SelectedObject = Nothing
                 TV.SelectedNode.Parent.Nodes.Remove(TV.SelectedNode)
                 提示信息StatusStripPanel.Text = "已成功删除指定表格！"
 
@@ -210,12 +211,14 @@ Public Class ReportDesigner
 
             ElseIf TV.SelectedNode.Tag.GetType Is GetType(ReportObjects.Text) Then
                 Report.ReportObjects.Remove(CType(TV.SelectedNode.Tag, ReportObject))
+                PG.SelectedObject = Nothing
                 TV.SelectedNode.Parent.Nodes.Remove(TV.SelectedNode)
                 提示信息StatusStripPanel.Text = "已成功删除指定文本框！"
 
             Else
                 提示信息StatusStripPanel.Text = "该对象无法删除！"
             End If
+            DA.Refresh()
         End If
 
     End Sub
@@ -410,6 +413,7 @@ Public Class ReportDesigner
         Dim d As New PrintPreviewDialog
         d.Document = Report.Document
         d.ShowDialog()
+        d.Dispose()
     End Sub
     Private Sub OpenPropertyDialog(ByVal sender As Object, ByVal e As EventArgs)
         Dim MI As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
@@ -453,11 +457,12 @@ Public Class ReportDesigner
 
             If d.ShowDialog = DialogResult.OK Then
                 I.Name = d.NameTB.Text
+                TV.SelectedNode.Text = I.Name
                 I.Content = d.ContentTB.Text
-                ' CSng throws if the box holds no number. Enum.Parse throws unless the text is a
-                ' TextType name.
-                I.Width = CSng(d.WidthTB.Text)
-                I.Height = CSng(d.HeightTB.Text)
+                ' A size is taken only when its box holds a number. Enum.Parse throws unless the
+                ' text is a TextType name.
+                If IsNumeric(d.WidthTB.Text) Then I.Width = CSng(d.WidthTB.Text)
+                If IsNumeric(d.HeightTB.Text) Then I.Height = CSng(d.HeightTB.Text)
                 I.Type = [Enum].Parse(GetType(TextType), d.BindCBX.Text)
                 I.TextWrap = d.AllowWrapCB.Checked
                 I.TextFont = CType(d.FontTB.Tag, Font)
@@ -480,15 +485,17 @@ Public Class ReportDesigner
             I.Table = CType(CType(MI.Tag, Table).Clone, Table)
             If I.ShowDialog = DialogResult.OK Then
                 ' The dialog edited a copy; its values go back into the report's own table and
-                ' columns, which the tree nodes hold. CSng throws if a box holds no number.
+                ' columns, which the tree nodes hold. A size is taken only when its box holds a
+                ' number.
                 Dim T As Table = CType(MI.Tag, Table)
                 T.Name = I.NameTB.Text
+                TV.SelectedNode.Text = T.Name
                 T.MapName = I.MapCBX.Text
-                T.Width = CSng(I.WidthTB.Text)
-                T.Height = CSng(I.HeightTB.Text)
-                T.HeadHeight = CSng(I.HeadHeightTB.Text)
-                T.RowHeight = CSng(I.RowHeightTB.Text)
-                T.BorderWidth = CSng(I.BorderWidthTB.Text)
+                If IsNumeric(I.WidthTB.Text) Then T.Width = CSng(I.WidthTB.Text)
+                If IsNumeric(I.HeightTB.Text) Then T.Height = CSng(I.HeightTB.Text)
+                If IsNumeric(I.HeadHeightTB.Text) Then T.HeadHeight = CSng(I.HeadHeightTB.Text)
+                If IsNumeric(I.RowHeightTB.Text) Then T.RowHeight = CSng(I.RowHeightTB.Text)
+                If IsNumeric(I.BorderWidthTB.Text) Then T.BorderWidth = CSng(I.BorderWidthTB.Text)
                 T.BorderColor = I.BorderColorTB.BackColor
                 T.AutoFillBlankRow = I.AllowFillBlankRowCB.Checked
                 For c As Integer = 0 To T.Columns.Count - 1
@@ -503,11 +510,11 @@ Public Class ReportDesigner
     End Sub
     ''' <summary>
     ''' This menu is shared by the tree and the drawing area, so it is rebuilt on every opening from
-    ''' TV.SelectedNode, whichever control it opened on. Root, category and stat column nodes cancel
-    ''' the menu.
+    ''' TV.SelectedNode, whichever control it opened on. No selection, and root, category and stat
+    ''' column nodes, cancel the menu.
     ''' </summary>
     Private Sub CMS_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CMS.Opening
-        If TV.SelectedNode Is Nothing Then Exit Sub
+        If TV.SelectedNode Is Nothing Then e.Cancel = True : Exit Sub
         If Not TV.SelectedNode.Tag Is Nothing Then
             If TV.SelectedNode.Tag.GetType Is GetType(Table) Then
                 e.Cancel = False

@@ -425,6 +425,16 @@ Public Class ReportTests
                  End Sub)
         Assert.Equal("成绩", Txt.Content)
         Assert.Equal(50.0F, Txt.Width)
+        ' A size box left empty or holding no number keeps the size.
+        OnDialog(Sub() Menu(Txt, "属性"),
+                 Sub(dlg)
+                     Dim p As PropertyText = CType(dlg, PropertyText)
+                     p.WidthTB.Text = ""
+                     p.HeightTB.Text = "高"
+                     p.Button3.PerformClick()
+                 End Sub)
+        Assert.Equal(50.0F, Txt.Width)
+        Assert.Equal(10.0F, Txt.Height)
     End Sub
 
     <Fact>
@@ -437,6 +447,7 @@ Public Class ReportTests
                      p.HeightTB.Text = "200"
                      p.RowHeightTB.Text = "7"
                      p.AllowFillBlankRowCB.Checked = True
+                     p.BorderWidthTB.Text = ""
                      p.ColumnsLB.SelectedIndex = 1
                      p.HeadTextTB.Text = "地址"
                      p.ColumnWidthTB.Text = "40"
@@ -447,6 +458,7 @@ Public Class ReportTests
         Assert.Equal(200.0F, Tbl.Height)
         Assert.Equal(7.0F, Tbl.RowHeight)
         Assert.True(Tbl.AutoFillBlankRow)
+        Assert.Equal(1.0F, Tbl.BorderWidth)
         Assert.Equal({"姓名", "地址", "科目"}, {Tbl.Columns(0).HeadText, Tbl.Columns(1).HeadText, Tbl.Columns(2).HeadText})
         Assert.Equal(40, Tbl.Columns(1).Width)
         Assert.Equal(30, Tbl.Columns(0).Width)
@@ -562,5 +574,11 @@ Public Class ReportTests
         Assert.True(Tbl.Selected And Not Txt.Selected)
         Menu(Nothing, "表格组", "学期")
         Assert.Equal("学期", Tbl.RowGroups.Single().MapName)
+        ' A click on an empty spot selects nothing; a right click there opens no menu.
+        Drag(UnitConvert.MMToPixel(5), UnitConvert.MMToPixel(5), UnitConvert.MMToPixel(5), UnitConvert.MMToPixel(5))
+        Assert.Null(D.TV.SelectedNode)
+        Dim e As New System.ComponentModel.CancelEventArgs
+        Run(D, "CMS_Opening", D.CMS, e)
+        Assert.True(e.Cancel)
     End Sub
 End Class
