@@ -563,4 +563,64 @@ Public Class ReportTests
         Menu(Nothing, "表格组", "学期")
         Assert.Equal("学期", Tbl.RowGroups.Single().MapName)
     End Sub
+
+    ''' <summary>With the table and the text net-selected, a press on a table handle resizes the table.</summary>
+    <Fact>
+    Public Sub PressOnAHandleOfOneOfTheSelectedResizesIt()
+        Designer()
+        Drag(UnitConvert.MMToPixel(5), UnitConvert.MMToPixel(5), UnitConvert.MMToPixel(30), UnitConvert.MMToPixel(30))
+        Assert.True(Tbl.Selected And Txt.Selected)
+        Dim x As Integer = UnitConvert.MMToPixel(Tbl.GetHandle(5).X), y As Integer = UnitConvert.MMToPixel(Tbl.GetHandle(5).Y)
+        Drag(x, y, x - 40, y - 40)
+        Assert.True(Tbl.Selected And Not Txt.Selected)
+        Assert.Equal(Mm(x - 40), Tbl.GetHandle(5).X, 3)
+    End Sub
+
+    ''' <summary>Null cells print: in a text bound to one and in a wrapping column, with and without groups.</summary>
+    <Fact>
+    Public Sub NullCellsPrint()
+        R.DataSource.Tables("用户").Rows(0)("姓名") = DBNull.Value
+        Txt.Type = TextType.表格数据
+        Txt.Content = "用户.姓名"
+        Tbl.Columns(0).RowLineWrap = True
+        Dim n As Integer = Printed()
+        Assert.Equal(n, R.Pages)
+        Tbl.RowGroups.Add(New TableRowGroup With {.MapName = "科目", .Sort = ""})
+        n = Printed()
+        Assert.Equal(n, R.Pages)
+    End Sub
+
+    ''' <summary>
+    ''' A grouped table's page takes a row only with its wrapped height and the group footers and
+    ''' headings drawn with it; a new outer group closes and reopens the inner one.
+    ''' </summary>
+    <Fact>
+    Public Sub GroupedTableRowsFitTheirPageAndInnerGroupsCloseWithTheOuter()
+        Dim t As DataTable = R.DataSource.Tables("用户")
+        t.Rows.Clear()
+        t.Rows.Add("甲", "住址", "A", 1, "1")
+        t.Rows.Add("乙", "住址", "A", 2, "1")
+        t.Rows.Add("丙", "住址", "B", 4, "1")
+        t.Rows.Add("丁", "住址", "B", 8, "1")
+        For Each m As String In {"科目", "学期"}
+            Tbl.RowGroups.Add(New TableRowGroup With {.MapName = m, .Sort = ""})
+            Tbl.RowGroups.Last().StatColumns.Add(New TableRowGroupStatColumn("成绩", TableRowGroupStatType.Sum))
+        Next
+        Tbl.Height = 50
+        Using b As New Bitmap(10, 10), g As Graphics = Graphics.FromImage(b)
+            g.PageUnit = GraphicsUnit.Millimeter
+            ' Header, two headings and A's rows end at 32; B's two footers, two headings and row would end at 62.
+            Assert.True(Tbl.Draw(g))
+            Assert.Equal(2, Tbl.RowGroups(0).Records)
+            Assert.True(Tbl.Draw(g))
+            Assert.Equal(1, Tbl.RowGroups(1).Records)
+            Assert.Equal(4D, Tbl.RowGroups(1).StatColumns(0).StatValue)
+            Assert.False(Tbl.Draw(g))
+            Assert.Equal(3, Tbl.CalTablePages(g))
+            t.Rows(1)("住址") = New String("住"c, 200)
+            Tbl.Columns(1).RowLineWrap = True
+            Assert.True(Tbl.Draw(g))
+            Assert.Equal(1, Tbl.RowGroups(0).Records)
+        End Using
+    End Sub
 End Class

@@ -559,8 +559,8 @@ Namespace ReportObjects
         ''' <summary>
         ''' Cellx is an untyped Object because it may hold a String, a parameter value or a DataRow
         ''' cell. For TextType.表格数据 the text is "table.column". Only the first data row is read.
-        ''' With no rows, Cellx stays Nothing, CStr turns that into an empty string, and nothing
-        ''' visible is printed.
+        ''' With no rows, or a null in that cell, Cellx stays Nothing, CStr turns that into an empty
+        ''' string, and nothing visible is printed.
         ''' </summary>
         Friend Overrides Function Draw(ByVal g As Graphics) As Boolean
             Dim FontBrush As Brush = New SolidBrush(_FontColor)
@@ -573,7 +573,7 @@ Namespace ReportObjects
                 Case TextType.表格数据
                     Dim Txts As String() = _Text.Split(CChar("."))
                     Dim Table As DataTable = Report.DataSource.Tables(Txts(0))
-                    If Table.Rows.Count > 0 Then
+                    If Table.Rows.Count > 0 AndAlso Not IsDBNull(Table.Rows(0)(Txts(1))) Then
                         Cellx = Table.Rows(0)(Txts(1))
                     End If
             End Select
@@ -611,6 +611,7 @@ Namespace ReportObjects
             _rectangle.Width = CSng(Element.Attributes("Width").InnerText)
             _rectangle.Height = CSng(Element.Attributes("Height").InnerText)
             ' The new Font is built as FontStyle.Regular from name and size only.
+            _TextFont.Dispose()
             _TextFont = New Font(Element.Attributes("FontName").InnerText, CSng(Element.Attributes("FontSize").InnerText), FontStyle.Regular)
             _FontColor = Color.FromName(Element.Attributes("FontColor").InnerText)
             _StringFormat.Alignment = CInt([Enum].Parse(_StringFormat.Alignment.GetType, Element.Attributes("Alignment").InnerText))
@@ -922,6 +923,7 @@ Namespace ReportObjects
                     drawArea.GraphicsList.UnselectAll()
                     o.Selected = True
                     drawArea.RaiseSelectedItemEvent(o)
+                    Exit Do
                 End If
                 selection_number = selection_number + 1
             Loop

@@ -370,7 +370,7 @@ Namespace ReportObjects
 
                     For column = 0 To Columns.Count - 1
                         If Columns(column).RowLineWrap = True Then
-                            Dim newRowHeight As Single = g.MeasureString(rs.Rows(row)(Columns(column).MapName), _TextFont, Columns(column).Width, sf).Height
+                            Dim newRowHeight As Single = g.MeasureString(rs.Rows(row)(Columns(column).MapName).ToString, _TextFont, Columns(column).Width, sf).Height
                             If newRowHeight > RowHeight Then RowHeight = newRowHeight
                         End If
                     Next
@@ -379,7 +379,8 @@ Namespace ReportObjects
                     ' CurrentRowIndex advances, so the row that does not fit becomes the first row
                     ' of the next page. Example: with Y = 20, Height = 100 and the header ending
                     ' at y = 26, a 6-high row fits while y + 6 - 20 <= 100, that is up to y = 114.
-                    If y + RowHeight - _rectangle.Y > _rectangle.Height Then    '加上一行的高度超出数据区，就换页
+                    ' The first row of a page is drawn even when taller, so a page always moves on.
+                    If row > rownum AndAlso y + RowHeight - _rectangle.Y > _rectangle.Height Then    '加上一行的高度超出数据区，就换页
                         pagefull = True
                         Exit For
                     End If
@@ -478,8 +479,27 @@ Namespace ReportObjects
 
                 rownum = CurrentRowIndex
                 For row = rownum To ds.Count - 1
+                    ' A change at one level closes and reopens every level inside it, so changed is
+                    ' the outermost level whose value differs from the row before; it and the levels
+                    ' inside it get a footer and a heading.
+                    Dim changed As Integer = RowGroups.Count
+                    For groupColumn = RowGroups.Count - 1 To 0 Step -1
+                        If row = 0 OrElse ds(row).Item(RowGroups(groupColumn).MapName) <> ds(row - 1).Item(RowGroups(groupColumn).MapName) Then changed = groupColumn
+                    Next
+
+                    RowHeight = Me._RowHeight
+                    For column = 0 To Columns.Count - 1
+                        If Columns(column).RowLineWrap = True Then
+                            Dim newRowHeight As Single = g.MeasureString(ds(row).Item(Columns(column).MapName).ToString, _TextFont, Columns(column).Width, sf).Height
+                            If newRowHeight > RowHeight Then RowHeight = newRowHeight
+                        End If
+                    Next
+
+                    ' The row must fit with its own height, the footers and headings drawn before it
+                    ' and, after the last row, every footer. The first row of a page is drawn whatever
+                    ' it needs, so a page always moves the table on.
                     '如果加上一行的高度后超出数据区，则返回页数已满标忮
-                    If y + Me._RowHeight - _rectangle.Y > _rectangle.Height Then
+                    If row > rownum AndAlso y + RowHeight + _RowHeight * ((RowGroups.Count - changed) * 2 + If(row = ds.Count - 1, RowGroups.Count, 0)) - _rectangle.Y > _rectangle.Height Then
                         pagefull = True
 
                         Exit For
@@ -512,8 +532,8 @@ Namespace ReportObjects
                         ' out of the old group's totals. Levels are checked innermost first, so an
                         ' inner footer appears above an outer one.
                         For groupColumn = RowGroups.Count - 1 To 0 Step -1
-                            'Check if group changes. If does then draw group aggretated value.
-                            If ds(row).Item(RowGroups(groupColumn).MapName) <> ds(row - 1).Item(RowGroups(groupColumn).MapName) Then
+                            'Check if group or an outer one changes. If does then draw group aggretated value.
+                            If groupColumn >= changed Then
                                 g.DrawLine(pen, x, y, x, y + _RowHeight)
                                 g.DrawLine(pen, x + Me.Width, y, x + Me.Width, y + _RowHeight)
 
@@ -533,6 +553,7 @@ Namespace ReportObjects
                                                 stat_value = RowGroups(groupColumn).StatColumns(groupSubColumn).StatValue / RowGroups(groupColumn).Records
                                             End If
                                         Case TableRowGroupStatType.Percentage
+                                            stat_value = 0
                                     End Select
                                     Dim stat_position As Single = 0
                                     Dim stat_width As Single = 0
@@ -575,7 +596,7 @@ Namespace ReportObjects
                         ' footers. Each level is indented by three spaces per level above it, so
                         ' the third level gets six spaces.
                         For groupColumn = 0 To RowGroups.Count - 1
-                            If ds(row).Item(RowGroups(groupColumn).MapName) <> ds(row - 1).Item(RowGroups(groupColumn).MapName) Then
+                            If groupColumn >= changed Then
                                 g.DrawLine(pen, x, y, x, y + _RowHeight)
                                 g.DrawLine(pen, x + Me.Width, y, x + Me.Width, y + _RowHeight)
 
@@ -598,14 +619,6 @@ Namespace ReportObjects
                             End If
                         Next
                     End If
-
-                    RowHeight = Me._RowHeight
-                    For column = 0 To Columns.Count - 1
-                        If Columns(column).RowLineWrap = True Then
-                            Dim newRowHeight As Single = g.MeasureString(ds(row).Item(Columns(column).MapName), _TextFont, Columns(column).Width, sf).Height
-                            If newRowHeight > RowHeight Then RowHeight = newRowHeight
-                        End If
-                    Next
 
                     '====Add statistic values calculate
                     For groupColumn = 0 To RowGroups.Count - 1
@@ -675,6 +688,7 @@ Namespace ReportObjects
                                             stat_value = RowGroups(groupColumn).StatColumns(groupSubColumn).StatValue / RowGroups(groupColumn).Records
                                         End If
                                     Case TableRowGroupStatType.Percentage
+                                        stat_value = 0
                                 End Select
                                 Dim stat_position As Single = 0
                                 Dim stat_width As Single = 0
@@ -730,6 +744,8 @@ Namespace ReportObjects
                 End If
             End If
 
+            pen.Dispose()
+            sf.Dispose()
             Return pagefull
 
         End Function
@@ -752,6 +768,8 @@ Namespace ReportObjects
 
             Name = Element.Attributes("Name").InnerText
             _MapName = Element.Attributes("MapName").InnerText
+            _BorderWidth = Element.Attributes("BorderWidth").InnerText
+            _BorderColor = Color.FromName(Element.Attributes("BorderColor").InnerText)
             _rectangle.X = Element.Attributes("Left").InnerText
             _rectangle.Y = Element.Attributes("Top").InnerText
             _rectangle.Width = Element.Attributes("Width").InnerText
@@ -885,19 +903,18 @@ Namespace ReportObjects
             For row As Integer = 0 To ds.Count - 1
                 Dim h As Single = _RowHeight
                 For Each c As TableColumn In Columns
-                    If c.RowLineWrap Then h = Math.Max(h, g.MeasureString(ds(row)(c.MapName), _TextFont, c.Width, sf).Height)
+                    If c.RowLineWrap Then h = Math.Max(h, g.MeasureString(ds(row)(c.MapName).ToString, _TextFont, c.Width, sf).Height)
                 Next
-                ' Without groups Draw tests the row's own height, with groups RowHeight.
-                If y + If(RowGroups.Count = 0, h, _RowHeight) > _rectangle.Height Then pages += 1 : y = head
-                For i As Integer = 0 To RowGroups.Count - 1
-                    If row = 0 Then
-                        y += _RowHeight
-                    ElseIf ds(row)(RowGroups(i).MapName) <> ds(row - 1)(RowGroups(i).MapName) Then
-                        y += _RowHeight * 2
-                    End If
-                    If row = ds.Count - 1 Then y += _RowHeight
+                ' As in Draw: the outermost changed level and those inside it take a footer and a
+                ' heading (the first row headings only), the last row every footer; they go with
+                ' the row, and the first row of a page stays on it.
+                Dim changed As Integer = RowGroups.Count
+                For i As Integer = RowGroups.Count - 1 To 0 Step -1
+                    If row = 0 OrElse ds(row)(RowGroups(i).MapName) <> ds(row - 1)(RowGroups(i).MapName) Then changed = i
                 Next
-                y += h
+                Dim extra As Single = _RowHeight * ((RowGroups.Count - changed) * If(row = 0, 1, 2) + If(row = ds.Count - 1, RowGroups.Count, 0))
+                If y > head AndAlso y + extra + h > _rectangle.Height Then pages += 1 : y = head
+                y += extra + h
             Next
             Return pages
         End Function
@@ -1080,6 +1097,8 @@ Namespace ReportObjects
 
                 y = y + _RowHeight
             Next
+            pen.Dispose()
+            sf.Dispose()
         End Sub
 
         Protected Sub SetRectangle(ByVal x As Single, ByVal y As Single, ByVal width As Single, ByVal height As Single)
@@ -1293,6 +1312,8 @@ Namespace ReportObjects
             Dim i As Integer
             NewTable.Name = Me.Name
             NewTable.MapName = Me.MapName
+            NewTable._rectangle.X = Me._rectangle.X
+            NewTable._rectangle.Y = Me._rectangle.Y
             NewTable.Width = Me.Width
             NewTable.Height = Me.Height
             NewTable.BorderWidth = Me.BorderWidth
