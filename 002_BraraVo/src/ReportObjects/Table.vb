@@ -479,13 +479,8 @@ Namespace ReportObjects
 
                 rownum = CurrentRowIndex
                 For row = rownum To ds.Count - 1
-                    ' A change at one level closes and reopens every level inside it, so changed is
-                    ' the outermost level whose value differs from the row before; it and the levels
-                    ' inside it get a footer and a heading.
-                    Dim changed As Integer = RowGroups.Count
-                    For groupColumn = RowGroups.Count - 1 To 0 Step -1
-                        If row = 0 OrElse ds(row).Item(RowGroups(groupColumn).MapName) <> ds(row - 1).Item(RowGroups(groupColumn).MapName) Then changed = groupColumn
-                    Next
+                    ' The changed level and the levels inside it get a footer and a heading.
+                    Dim changed As Integer = ChangedGroup(ds, row)
 
                     RowHeight = Me._RowHeight
                     For column = 0 To Columns.Count - 1
@@ -908,15 +903,25 @@ Namespace ReportObjects
                 ' As in Draw: the outermost changed level and those inside it take a footer and a
                 ' heading (the first row headings only), the last row every footer; they go with
                 ' the row, and the first row of a page stays on it.
-                Dim changed As Integer = RowGroups.Count
-                For i As Integer = RowGroups.Count - 1 To 0 Step -1
-                    If row = 0 OrElse ds(row)(RowGroups(i).MapName) <> ds(row - 1)(RowGroups(i).MapName) Then changed = i
-                Next
+                Dim changed As Integer = ChangedGroup(ds, row)
                 Dim extra As Single = _RowHeight * ((RowGroups.Count - changed) * If(row = 0, 1, 2) + If(row = ds.Count - 1, RowGroups.Count, 0))
                 If y > head AndAlso y + extra + h > _rectangle.Height Then pages += 1 : y = head
                 y += extra + h
             Next
             Return pages
+        End Function
+
+        ''' <summary>
+        ''' A change at one level closes and reopens every level inside it, so this is the outermost
+        ''' group level whose value differs from the row before (0 for the first row), or
+        ''' RowGroups.Count when none does.
+        ''' </summary>
+        Private Function ChangedGroup(ByVal ds As DataView, ByVal row As Integer) As Integer
+            Dim changed As Integer = RowGroups.Count
+            For i As Integer = RowGroups.Count - 1 To 0 Step -1
+                If row = 0 OrElse ds(row)(RowGroups(i).MapName) <> ds(row - 1)(RowGroups(i).MapName) Then changed = i
+            Next
+            Return changed
         End Function
 
         ''' <summary>
