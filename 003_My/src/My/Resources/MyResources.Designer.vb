@@ -21,8 +21,7 @@ Namespace My.Resources
         Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(_resMgr, Nothing) Then
-                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("TestControls.MyResources", GetType(MyResources).Assembly)
-                    _resMgr = temp
+                    _resMgr = New Global.System.Resources.ResourceManager("TestControls.MyResources", GetType(MyResources).Assembly)
                 End If
                 Return _resMgr
             End Get
