@@ -20,7 +20,7 @@ Partial Class GridForm
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.Button1 = New System.Windows.Forms.Button
-        Me.NumbericTextBox1 = New BraraVo.NumericTextBox
+        Me.NumericTextBox1 = New BraraVo.NumericTextBox
         Me.fgv = New BraraVo.FlyingGridView
         Me.DropDownList1 = New BraraVo.DropDownList
         CType(Me.fgv, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -34,14 +34,14 @@ Partial Class GridForm
         Me.Button1.TabIndex = 1
         Me.Button1.Text = "Button1"
         '
-        'NumbericTextBox1
+        'NumericTextBox1
         '
-        Me.NumbericTextBox1.Location = New System.Drawing.Point(251, 344)
-        Me.NumbericTextBox1.Name = "NumbericTextBox1"
-        Me.NumbericTextBox1.Nullable = True
-        Me.NumbericTextBox1.Size = New System.Drawing.Size(100, 21)
-        Me.NumbericTextBox1.TabIndex = 2
-        Me.NumbericTextBox1.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.NumericTextBox1.Location = New System.Drawing.Point(251, 344)
+        Me.NumericTextBox1.Name = "NumericTextBox1"
+        Me.NumericTextBox1.Nullable = True
+        Me.NumericTextBox1.Size = New System.Drawing.Size(100, 21)
+        Me.NumericTextBox1.TabIndex = 2
+        Me.NumericTextBox1.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'fgv
         '
@@ -67,7 +67,7 @@ Partial Class GridForm
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(470, 377)
         Me.Controls.Add(Me.DropDownList1)
-        Me.Controls.Add(Me.NumbericTextBox1)
+        Me.Controls.Add(Me.NumericTextBox1)
         Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.fgv)
         Me.Name = "GridForm"
@@ -79,6 +79,6 @@ Partial Class GridForm
     End Sub
     Friend WithEvents fgv As BraraVo.FlyingGridView
     Friend WithEvents Button1 As System.Windows.Forms.Button
-    Friend WithEvents NumbericTextBox1 As BraraVo.NumericTextBox
+    Friend WithEvents NumericTextBox1 As BraraVo.NumericTextBox
     Friend WithEvents DropDownList1 As BraraVo.DropDownList
 End Class

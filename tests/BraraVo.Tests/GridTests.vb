@@ -164,7 +164,7 @@ Public Class GridTests
     Public Sub NumericTextBoxTakesNumbersAndEmptyOnlyWhenNullable()
         Using f As New TestControls.GridForm
             f.Show()
-            Dim nb As NumericTextBox = f.NumbericTextBox1
+            Dim nb As NumericTextBox = f.NumericTextBox1
             Dim typed As Func(Of Char, Boolean) = Function(c)
                                                       Dim e As New KeyPressEventArgs(c)
                                                       Fire(nb, "OnKeyPress", e)
