@@ -4,7 +4,7 @@ Option Explicit On
 Partial Friend NotInheritable Class MySettings
     Inherits Global.System.Configuration.ApplicationSettingsBase
 
-    Private Shared m_Value As MySettings
+    Private Shared defaultInstance As MySettings
 
     Private Shared m_SyncObject As Object = New Object
 
@@ -12,16 +12,16 @@ Partial Friend NotInheritable Class MySettings
     End Sub
 
     <Global.System.Diagnostics.DebuggerNonUserCodeAttribute()> _
-    Public Shared ReadOnly Property Value() As MySettings
+    Public Shared ReadOnly Property [Default]() As MySettings
         Get
-            If m_Value Is Nothing Then
+            If defaultInstance Is Nothing Then
                 SyncLock m_SyncObject
-                    If m_Value Is Nothing Then
-                        m_Value = New MySettings()
+                    If defaultInstance Is Nothing Then
+                        defaultInstance = New MySettings()
                     End If
                 End SyncLock
             End If
-            Return m_Value
+            Return defaultInstance
         End Get
     End Property
 End Class
