@@ -43,8 +43,8 @@ Friend Class DataGridViewDatePickerCell
     Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
         MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
         ' Nothing is wired when the grid's editor is some other control type.
-        Dim ctl_Day As DataGridViewDatePickerEditingControl = TryCast(DataGridView.EditingControl, DataGridViewDatePickerEditingControl)
-        If ctl_Day Is Nothing Then Exit Sub
+        Dim ctl As DataGridViewDatePickerEditingControl = TryCast(DataGridView.EditingControl, DataGridViewDatePickerEditingControl)
+        If ctl Is Nothing Then Exit Sub
 
         ' The cell must sit in a DataGridViewDatePickerColumn, or this cast throws before the
         ' editor text is set.
@@ -52,13 +52,13 @@ Friend Class DataGridViewDatePickerCell
         ' A non-string formatted value, Nothing included, starts the picker at today's date as
         ' Date.ToString formats it.
         If TypeOf initialFormattedValue Is String Then
-            ctl_Day.Text = CStr(initialFormattedValue)
+            ctl.Text = CStr(initialFormattedValue)
         Else
-            ctl_Day.Text = Today.ToString()
+            ctl.Text = Today.ToString()
         End If
         ' Paired with the RemoveHandler in DetachEditingControl. Without that removal, an
         ' editor used for a later cell would keep calling back into this cell.
-        AddHandler ctl_Day.ValueChanged, AddressOf SelectedDateChanged
+        AddHandler ctl.ValueChanged, AddressOf SelectedDateChanged
     End Sub
 
     Public Overrides Sub DetachEditingControl()
@@ -69,9 +69,9 @@ Friend Class DataGridViewDatePickerCell
             Throw New InvalidOperationException()
         End If
 
-        Dim ctl_Day As DataGridViewDatePickerEditingControl = TryCast(dgv.EditingControl, DataGridViewDatePickerEditingControl)
-        If ctl_Day IsNot Nothing Then
-            RemoveHandler ctl_Day.ValueChanged, AddressOf SelectedDateChanged
+        Dim ctl As DataGridViewDatePickerEditingControl = TryCast(dgv.EditingControl, DataGridViewDatePickerEditingControl)
+        If ctl IsNot Nothing Then
+            RemoveHandler ctl.ValueChanged, AddressOf SelectedDateChanged
         End If
 
         MyBase.DetachEditingControl()
