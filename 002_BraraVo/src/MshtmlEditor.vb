@@ -17,42 +17,42 @@ Public Class MshtmlEditor
     ''' matching caption do nothing here.
     ''' </summary>
     Private Sub ToolStrip1_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ToolStrip1.ItemClicked, ToolStrip2.ItemClicked, ToolStrip3.ItemClicked
-        Dim md As String = e.ClickedItem.Text
-        If md = "剪切" Then
+        Dim caption As String = e.ClickedItem.Text
+        If caption = "剪切" Then
             Me.Editor.Document.execCommand("cut", False)
-        ElseIf md = "复制" Then
+        ElseIf caption = "复制" Then
             Me.Editor.Document.execCommand("copy", False)
-        ElseIf md = "粘贴" Then
+        ElseIf caption = "粘贴" Then
             Me.Editor.Document.execCommand("paste", False)
-        ElseIf md = "撤销" Then
+        ElseIf caption = "撤销" Then
             Me.Editor.Document.execCommand("undo", False)
-        ElseIf md = "恢复" Then
+        ElseIf caption = "恢复" Then
             Me.Editor.Document.execCommand("redo", False)
-        ElseIf md = "打印" Then
+        ElseIf caption = "打印" Then
             Me.Editor.Print(True, String.Empty)
-        ElseIf md = "加粗" Then
+        ElseIf caption = "加粗" Then
             Me.Editor.Document.execCommand("bold", False)
-        ElseIf md = "斜体" Then
+        ElseIf caption = "斜体" Then
             Me.Editor.Document.execCommand("italic", False)
-        ElseIf md = "底杠" Then
+        ElseIf caption = "底杠" Then
             Me.Editor.Document.execCommand("underline", False)
-        ElseIf md = "前景色" Then
+        ElseIf caption = "前景色" Then
             Dim cd As New ColorDialog
             If cd.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 Me.Editor.SelectionForeColor = cd.Color
             End If
-        ElseIf md = "背景色" Then
+        ElseIf caption = "背景色" Then
             Dim cd As New ColorDialog
             If cd.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 Me.Editor.SelectionBackColor = cd.Color
             End If
-        ElseIf md = "字体" Then
+        ElseIf caption = "字体" Then
             Dim fd As New FontDialog
             fd.Font = Me.Editor.SelectionFont
             If fd.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 Me.Editor.SelectionFont = fd.Font
             End If
-        ElseIf md = "插入图片" Then
+        ElseIf caption = "插入图片" Then
             OnInsertImage()
         End If
     End Sub
@@ -74,9 +74,9 @@ Public Class MshtmlEditor
         ' The picture goes at the end of the body, not at the caret.
         Dim img As IHTMLImgElement = Editor.Document.createElement("img")
         img.src = imgsrc
-        Dim hm As IHTMLDOMNode = img
-        Dim lhm As IHTMLDOMNode = Editor.Document.body
-        lhm.appendChild(hm)
+        Dim imgNode As IHTMLDOMNode = img
+        Dim bodyNode As IHTMLDOMNode = Editor.Document.body
+        bodyNode.appendChild(imgNode)
     End Sub
 
     Friend Sub OnUploadFile(ByVal FileName As String)
@@ -114,15 +114,14 @@ Public Class MshtmlEditor
         html.Append("<body>")
         html.Append(body)
         html.Append("</body></html>")
-        Dim test2 As String = html.ToString
+        Dim page As String = html.ToString
 
         ' Unicode's preamble decodes to one U+FEFF character, so the loaded string starts with a
         ' UTF-16 byte-order mark, matching the editor's Unicode DocumentEncoding.
         Dim buf() As Byte = System.Text.Encoding.Unicode.GetPreamble
-        Dim src As String = System.Text.Encoding.Unicode.GetString(buf, 0, buf.Length)
-        Dim str As String = src & test2
+        Dim bom As String = System.Text.Encoding.Unicode.GetString(buf, 0, buf.Length)
 
-        Me.Editor.LoadDocument(str)
+        Me.Editor.LoadDocument(bom & page)
 
     End Sub
 
