@@ -3,17 +3,17 @@
 ''' </summary>
 Public Class FlyingGridView
     Inherits Windows.Forms.DataGridView
-    Dim sm As New ContextMenuStrip
+    Dim rowHeaderMenu As New ContextMenuStrip
     Protected Overrides Sub OnCreateControl()
         MyBase.OnCreateControl()
         Dim item As New ToolStripMenuItem
         item.Text = "删除"
         AddHandler item.Click, AddressOf DeleteRow
-        sm.Items.Add(item)
+        rowHeaderMenu.Items.Add(item)
         item = New ToolStripMenuItem
         item.Text = "复制"
         AddHandler item.Click, AddressOf CopyCells
-        sm.Items.Add(item)
+        rowHeaderMenu.Items.Add(item)
     End Sub
 
     Private Sub DeleteRow(ByVal s As Object, ByVal e As EventArgs)
@@ -52,7 +52,7 @@ Public Class FlyingGridView
         MyBase.OnRowHeaderMouseClick(e)
         If e.Button = MouseButtons.Right Then
             ' e.Location is relative to the header cell.
-            sm.Show(Me, GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, False).Location + New Size(e.Location))
+            rowHeaderMenu.Show(Me, GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, False).Location + New Size(e.Location))
         End If
         If e.Button = MouseButtons.Left Then
             ' A left click on a row header commits any pending edit.

@@ -16,7 +16,7 @@ Public Class GridTests
     End Function
 
     Private Shared Function Menu(ByVal g As FlyingGridView) As ContextMenuStrip
-        Return CType(GetType(FlyingGridView).GetField("sm", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(g), ContextMenuStrip)
+        Return CType(GetType(FlyingGridView).GetField("rowHeaderMenu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(g), ContextMenuStrip)
     End Function
 
     <Fact>
