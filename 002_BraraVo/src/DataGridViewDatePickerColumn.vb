@@ -30,10 +30,9 @@ Friend Class DataGridViewDatePickerCell
     Public Overrides Function KeyEntersEditMode(ByVal ke As System.Windows.Forms.KeyEventArgs) As Boolean
         ' Letters, digits, the NumPad0 to F24 range, OEM punctuation and Space without Shift
         ' start editing. F1, F10 and any Alt or Ctrl combination are excluded and left to the
-        ' base rule; the empty branch is that fall-through.
+        ' base rule.
         If ((ke.KeyCode >= Keys.A AndAlso ke.KeyCode <= Keys.Z) OrElse (ke.KeyCode >= Keys.D0 AndAlso ke.KeyCode <= Keys.D9) OrElse ((ke.KeyCode >= Keys.NumPad0 AndAlso ke.KeyCode <= Keys.F24)) OrElse (ke.KeyCode >= Keys.OemSemicolon AndAlso ke.KeyCode <= Keys.Oem102)) OrElse (ke.KeyCode = Keys.Space AndAlso Not ke.Shift) Then
-            If ke.KeyCode = Keys.F1 OrElse ke.KeyCode = Keys.F10 OrElse ke.Alt OrElse ke.Control Then
-            Else
+            If Not (ke.KeyCode = Keys.F1 OrElse ke.KeyCode = Keys.F10 OrElse ke.Alt OrElse ke.Control) Then
                 Return True
             End If
         End If
@@ -261,8 +260,7 @@ Friend Class DataGridViewDatePickerEditingControl
 
     Public Sub PrepareEditingControlForEdit(ByVal selectAll As Boolean) Implements IDataGridViewEditingControl.PrepareEditingControlForEdit
         ' Nothing is selected for select-all. Otherwise the cell is marked dirty at once.
-        If selectAll Then
-        Else
+        If Not selectAll Then
             NotifyDataGridViewOfValueChange()
         End If
     End Sub

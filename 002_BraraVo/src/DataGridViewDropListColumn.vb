@@ -32,8 +32,7 @@ Friend Class DataGridViewDropListCell
         ' Same start-edit rule as the date picker cell. F1, F10, Alt and Ctrl fall through to
         ' the base rule.
         If ((ke.KeyCode >= Keys.A AndAlso ke.KeyCode <= Keys.Z) OrElse (ke.KeyCode >= Keys.D0 AndAlso ke.KeyCode <= Keys.D9) OrElse ((ke.KeyCode >= Keys.NumPad0 AndAlso ke.KeyCode <= Keys.F24)) OrElse (ke.KeyCode >= Keys.OemSemicolon AndAlso ke.KeyCode <= Keys.Oem102)) OrElse (ke.KeyCode = Keys.Space AndAlso Not ke.Shift) Then
-            If ke.KeyCode = Keys.F1 OrElse ke.KeyCode = Keys.F10 OrElse ke.Alt OrElse ke.Control Then
-            Else
+            If Not (ke.KeyCode = Keys.F1 OrElse ke.KeyCode = Keys.F10 OrElse ke.Alt OrElse ke.Control) Then
                 Return True
             End If
         End If

@@ -89,8 +89,7 @@ Public Class MshtmlEditor
     Public Sub AddNewImage(ByVal img As DBImage)
         Me.DBImageList.Add(img)
         ' The list always gets the image; the gallery is told only once it exists.
-        If _imgGallery Is Nothing Then
-        Else
+        If _imgGallery IsNot Nothing Then
             _imgGallery.AddNewImage(img)
         End If
     End Sub
