@@ -176,7 +176,7 @@ Friend Class DataGridViewDatePickerEditingControl
             ' Each assignment raises the picker's DropDown or CloseUp event through the base
             ' class, even when the value does not change.
             _DroppedDown = value
-            If value = True Then
+            If value Then
                 MyBase.OnDropDown(New EventArgs)
                 Debug.WriteLine("Mybase.OnDropDown")
             Else
