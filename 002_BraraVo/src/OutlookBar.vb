@@ -67,10 +67,10 @@ Public Class OutlookBar
             header.Dispose()
         Next
         _Headers.Clear()
-        For Each cate As OutlookBarCategory In _Categories
+        For Each category As OutlookBarCategory In _Categories
             Dim header As New Button
-            header.Text = cate.Text
-            header.Tag = cate
+            header.Text = category.Text
+            header.Tag = category
             header.Height = 25
             AddHandler header.Click, AddressOf Header_Click
             _Headers.Add(header)
