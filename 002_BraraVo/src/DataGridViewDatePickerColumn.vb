@@ -30,10 +30,9 @@ Friend Class DataGridViewDatePickerCell
     Public Overrides Function KeyEntersEditMode(ByVal ke As System.Windows.Forms.KeyEventArgs) As Boolean
         ' Letters, digits, the NumPad0 to F24 range, OEM punctuation and Space without Shift
         ' start editing. F1, F10 and any Alt or Ctrl combination are excluded and left to the
-        ' base rule; the empty branch is that fall-through.
+        ' base rule.
         If ((ke.KeyCode >= Keys.A AndAlso ke.KeyCode <= Keys.Z) OrElse (ke.KeyCode >= Keys.D0 AndAlso ke.KeyCode <= Keys.D9) OrElse ((ke.KeyCode >= Keys.NumPad0 AndAlso ke.KeyCode <= Keys.F24)) OrElse (ke.KeyCode >= Keys.OemSemicolon AndAlso ke.KeyCode <= Keys.Oem102)) OrElse (ke.KeyCode = Keys.Space AndAlso Not ke.Shift) Then
-            If ke.KeyCode = Keys.F1 OrElse ke.KeyCode = Keys.F10 OrElse ke.Alt OrElse ke.Control Then
-            Else
+            If Not (ke.KeyCode = Keys.F1 OrElse ke.KeyCode = Keys.F10 OrElse ke.Alt OrElse ke.Control) Then
                 Return True
             End If
         End If
@@ -43,8 +42,8 @@ Friend Class DataGridViewDatePickerCell
     Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
         MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
         ' Nothing is wired when the grid's editor is some other control type.
-        Dim ctl_Day As DataGridViewDatePickerEditingControl = TryCast(DataGridView.EditingControl, DataGridViewDatePickerEditingControl)
-        If ctl_Day Is Nothing Then Exit Sub
+        Dim ctl As DataGridViewDatePickerEditingControl = TryCast(DataGridView.EditingControl, DataGridViewDatePickerEditingControl)
+        If ctl Is Nothing Then Exit Sub
 
         ' The cell must sit in a DataGridViewDatePickerColumn, or this cast throws before the
         ' editor text is set.
@@ -52,13 +51,13 @@ Friend Class DataGridViewDatePickerCell
         ' A non-string formatted value, Nothing included, starts the picker at today's date as
         ' Date.ToString formats it.
         If TypeOf initialFormattedValue Is String Then
-            ctl_Day.Text = CStr(initialFormattedValue)
+            ctl.Text = CStr(initialFormattedValue)
         Else
-            ctl_Day.Text = Today.ToString()
+            ctl.Text = Today.ToString()
         End If
         ' Paired with the RemoveHandler in DetachEditingControl. Without that removal, an
         ' editor used for a later cell would keep calling back into this cell.
-        AddHandler ctl_Day.ValueChanged, AddressOf SelectedDateChanged
+        AddHandler ctl.ValueChanged, AddressOf SelectedDateChanged
     End Sub
 
     Public Overrides Sub DetachEditingControl()
@@ -69,9 +68,9 @@ Friend Class DataGridViewDatePickerCell
             Throw New InvalidOperationException()
         End If
 
-        Dim ctl_Day As DataGridViewDatePickerEditingControl = TryCast(dgv.EditingControl, DataGridViewDatePickerEditingControl)
-        If ctl_Day IsNot Nothing Then
-            RemoveHandler ctl_Day.ValueChanged, AddressOf SelectedDateChanged
+        Dim ctl As DataGridViewDatePickerEditingControl = TryCast(dgv.EditingControl, DataGridViewDatePickerEditingControl)
+        If ctl IsNot Nothing Then
+            RemoveHandler ctl.ValueChanged, AddressOf SelectedDateChanged
         End If
 
         MyBase.DetachEditingControl()
@@ -177,7 +176,7 @@ Friend Class DataGridViewDatePickerEditingControl
             ' Each assignment raises the picker's DropDown or CloseUp event through the base
             ' class, even when the value does not change.
             _DroppedDown = value
-            If value = True Then
+            If value Then
                 MyBase.OnDropDown(New EventArgs)
                 Debug.WriteLine("Mybase.OnDropDown")
             Else
@@ -261,8 +260,7 @@ Friend Class DataGridViewDatePickerEditingControl
 
     Public Sub PrepareEditingControlForEdit(ByVal selectAll As Boolean) Implements IDataGridViewEditingControl.PrepareEditingControlForEdit
         ' Nothing is selected for select-all. Otherwise the cell is marked dirty at once.
-        If selectAll Then
-        Else
+        If Not selectAll Then
             NotifyDataGridViewOfValueChange()
         End If
     End Sub
