@@ -248,12 +248,12 @@ Namespace ReportObjects
             sf.Alignment = StringAlignment.Center
             sf.LineAlignment = StringAlignment.Center
 
-            Dim TempHeadGroup As Single = 0
+            Dim HeadGroupWidth As Single = 0
             ' Set True when any column has a group name. The header then takes two HeadHeight
             ' bands: group headings in the first and column headings in the second.
-            Dim ExistsNullHead As Boolean = False
+            Dim HasHeadGroups As Boolean = False
 
-            ' Neighbouring columns with the same group name share one heading. TempHeadGroup adds
+            ' Neighbouring columns with the same group name share one heading. HeadGroupWidth adds
             ' up their widths until the next column's name differs, and the name is then centred
             ' over that span. Example: widths 20 and 30 in one group give a 50-wide heading
             ' starting at x - 50. Only adjacent columns merge, and no divider is drawn inside a
@@ -264,16 +264,16 @@ Namespace ReportObjects
                     x += Columns(i).Width
                     g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
                 Else
-                    ExistsNullHead = True
-                    TempHeadGroup = TempHeadGroup + Columns(i).Width
+                    HasHeadGroups = True
+                    HeadGroupWidth = HeadGroupWidth + Columns(i).Width
 
                     If i = Columns.Count - 1 Then
                         x += Columns(i).Width
                         g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
                         If Columns(i).HeadGroupName <> "" Then
-                            rect.X = x - TempHeadGroup
+                            rect.X = x - HeadGroupWidth
                             rect.Y = y
-                            rect.Width = TempHeadGroup
+                            rect.Width = HeadGroupWidth
                             rect.Height = Me._HeadHeight
                             g.DrawString(Columns(i).HeadGroupName, Me._TextFont, Brushes.Black, rect, sf)
                         End If
@@ -282,13 +282,13 @@ Namespace ReportObjects
                             x += Columns(i).Width
                             g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
 
-                            rect.X = x - TempHeadGroup
+                            rect.X = x - HeadGroupWidth
                             rect.Y = y
-                            rect.Width = TempHeadGroup
+                            rect.Width = HeadGroupWidth
                             rect.Height = Me._HeadHeight
                             g.DrawString(Columns(i).HeadGroupName, Me._TextFont, Brushes.Black, rect, sf)
 
-                            TempHeadGroup = 0
+                            HeadGroupWidth = 0
                         Else
                             x += Columns(i).Width
                         End If
@@ -301,7 +301,7 @@ Namespace ReportObjects
 
             ' The second band starts here. Its left border is drawn separately because the loop
             ' below draws only right-hand dividers.
-            If ExistsNullHead Then
+            If HasHeadGroups Then
                 y += Me._HeadHeight
                 g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
             End If
@@ -315,7 +315,7 @@ Namespace ReportObjects
 
                 ' A column without a group name has no line between the two bands, so its heading
                 ' is centred over both bands, starting one band higher.
-                If (ExistsNullHead And Columns(i).HeadGroupName = "") Then
+                If (HasHeadGroups And Columns(i).HeadGroupName = "") Then
                     rect.Height = Me._HeadHeight * 2
                     rect.Y = y - Me._HeadHeight
                 Else
@@ -512,11 +512,11 @@ Namespace ReportObjects
                             rect.Y = y
                             rect.Width = _rectangle.Width
                             rect.Height = _RowHeight
-                            Dim tt_group_level As String = ""
+                            Dim indent As String = ""
                             For groupCol = 0 To groupColumn - 1
-                                tt_group_level += "   "
+                                indent += "   "
                             Next
-                            g.DrawString(tt_group_level + ds(row).Item(RowGroups(groupColumn).MapName).ToString, _TextFont, Brushes.Black, rect, sf)
+                            g.DrawString(indent + ds(row).Item(RowGroups(groupColumn).MapName).ToString, _TextFont, Brushes.Black, rect, sf)
 
                             y = y + _RowHeight
                             g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
@@ -602,12 +602,12 @@ Namespace ReportObjects
                                 sf.Alignment = StringAlignment.Near
                                 sf.LineAlignment = StringAlignment.Near
 
-                                Dim tt_group_level As String = ""
+                                Dim indent As String = ""
                                 For groupCol = 0 To groupColumn - 1
-                                    tt_group_level += "   "
+                                    indent += "   "
                                 Next
 
-                                g.DrawString(tt_group_level + ds(row).Item(RowGroups(groupColumn).MapName).ToString, _TextFont, Brushes.Black, rect, sf)
+                                g.DrawString(indent + ds(row).Item(RowGroups(groupColumn).MapName).ToString, _TextFont, Brushes.Black, rect, sf)
 
                                 y = y + _RowHeight
                                 g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
@@ -755,11 +755,11 @@ Namespace ReportObjects
             ' Load the object's properties.
 
             Dim elem As XmlElement
-            Dim elem1 As XmlElement
-            Dim elem2 As XmlElement
-            Dim Columns As TableColumn
-            Dim RowGroups As TableRowGroup
-            Dim StatColumns As TableRowGroupStatColumn
+            Dim groupElem As XmlElement
+            Dim statElem As XmlElement
+            Dim Column As TableColumn
+            Dim RowGroup As TableRowGroup
+            Dim StatColumn As TableRowGroupStatColumn
 
             Name = Element.Attributes("Name").InnerText
             _MapName = Element.Attributes("MapName").InnerText
@@ -776,37 +776,37 @@ Namespace ReportObjects
             ' Each column added here goes through OnAddTableColumn, so once columns exist the
             ' Width read above is replaced by the sum of the column widths.
             For Each elem In Element("Columns").ChildNodes
-                Columns = New TableColumn
-                Columns.MapName = elem.Attributes("MapName").InnerText
-                Columns.HeadText = elem.Attributes("HeadText").InnerText
-                Columns.ValueFormat = elem.Attributes("ValueFormat").InnerText
-                Columns.HeadGroupName = elem.Attributes("HeadGroupName").InnerText
+                Column = New TableColumn
+                Column.MapName = elem.Attributes("MapName").InnerText
+                Column.HeadText = elem.Attributes("HeadText").InnerText
+                Column.ValueFormat = elem.Attributes("ValueFormat").InnerText
+                Column.HeadGroupName = elem.Attributes("HeadGroupName").InnerText
                 ' The enum text must match the names ToString wrote, or Parse throws.
-                Columns.HeadGroupStyle = TableColumnHeadGroupStyle.Parse(Columns.HeadGroupStyle.GetType, elem.Attributes("HeadGroupStyle").InnerText)
-                Columns.Width = elem.Attributes("Width").InnerText
-                Columns.HeadAlignment = System.Drawing.StringAlignment.Parse(Columns.HeadAlignment.GetType, elem.Attributes("HeadAlignment").InnerText)
-                Columns.HeadLineAlignment = System.Drawing.StringAlignment.Parse(Columns.HeadLineAlignment.GetType, elem.Attributes("HeadLineAlignment").InnerText)
-                Columns.HeadLineWrap = elem.Attributes("HeadLineWrap").InnerText
-                Columns.RowAlignment = System.Drawing.StringAlignment.Parse(Columns.RowAlignment.GetType, elem.Attributes("RowAlignment").InnerText)
-                Columns.RowLineAlignment = System.Drawing.StringAlignment.Parse(Columns.RowLineAlignment.GetType, elem.Attributes("RowLineAlignment").InnerText)
-                Columns.RowLineWrap = elem.Attributes("RowLineWrap").InnerText
-                Me.Columns.Add(Columns)
+                Column.HeadGroupStyle = TableColumnHeadGroupStyle.Parse(Column.HeadGroupStyle.GetType, elem.Attributes("HeadGroupStyle").InnerText)
+                Column.Width = elem.Attributes("Width").InnerText
+                Column.HeadAlignment = System.Drawing.StringAlignment.Parse(Column.HeadAlignment.GetType, elem.Attributes("HeadAlignment").InnerText)
+                Column.HeadLineAlignment = System.Drawing.StringAlignment.Parse(Column.HeadLineAlignment.GetType, elem.Attributes("HeadLineAlignment").InnerText)
+                Column.HeadLineWrap = elem.Attributes("HeadLineWrap").InnerText
+                Column.RowAlignment = System.Drawing.StringAlignment.Parse(Column.RowAlignment.GetType, elem.Attributes("RowAlignment").InnerText)
+                Column.RowLineAlignment = System.Drawing.StringAlignment.Parse(Column.RowLineAlignment.GetType, elem.Attributes("RowLineAlignment").InnerText)
+                Column.RowLineWrap = elem.Attributes("RowLineWrap").InnerText
+                Me.Columns.Add(Column)
             Next
 
-            For Each elem1 In Element("RowGroups").ChildNodes
-                RowGroups = New TableRowGroup
-                RowGroups.MapName = elem1.Attributes("MapName").InnerText
-                RowGroups.Sort = elem1.Attributes("Sort").InnerText
-                RowGroups.GroupHead = elem1.Attributes("GroupHead").InnerText
-                RowGroups.GroupFoot = elem1.Attributes("GroupFoot").InnerText
-                Me.RowGroups.Add(RowGroups)
+            For Each groupElem In Element("RowGroups").ChildNodes
+                RowGroup = New TableRowGroup
+                RowGroup.MapName = groupElem.Attributes("MapName").InnerText
+                RowGroup.Sort = groupElem.Attributes("Sort").InnerText
+                RowGroup.GroupHead = groupElem.Attributes("GroupHead").InnerText
+                RowGroup.GroupFoot = groupElem.Attributes("GroupFoot").InnerText
+                Me.RowGroups.Add(RowGroup)
 
                 ' Every child element of a RowGroup is read as a stat column, whatever its name.
-                For Each elem2 In elem1.ChildNodes
-                    StatColumns = New TableRowGroupStatColumn
-                    StatColumns.MapName = elem2.Attributes("MapName").InnerText
-                    StatColumns.StatType = TableRowGroupStatType.Parse(StatColumns.StatType.GetType, elem2.Attributes("StatType").InnerText)
-                    RowGroups.StatColumns.Add(StatColumns)
+                For Each statElem In groupElem.ChildNodes
+                    StatColumn = New TableRowGroupStatColumn
+                    StatColumn.MapName = statElem.Attributes("MapName").InnerText
+                    StatColumn.StatType = TableRowGroupStatType.Parse(StatColumn.StatType.GetType, statElem.Attributes("StatType").InnerText)
+                    RowGroup.StatColumns.Add(StatColumn)
                 Next
             Next
         End Function
@@ -954,8 +954,8 @@ Namespace ReportObjects
             sf.Alignment = StringAlignment.Center
             sf.LineAlignment = StringAlignment.Center
 
-            Dim TempHeadGroup As Single = 0
-            Dim ExistsNullHead As Boolean = False
+            Dim HeadGroupWidth As Single = 0
+            Dim HasHeadGroups As Boolean = False
 
             For i = 0 To Columns.Count - 1
                 '如果表头列组名为空，不画表头，只画边界。否则画表头和边界
@@ -963,16 +963,16 @@ Namespace ReportObjects
                     x += Columns(i).Width
                     g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
                 Else
-                    ExistsNullHead = True
-                    TempHeadGroup = TempHeadGroup + Columns(i).Width
+                    HasHeadGroups = True
+                    HeadGroupWidth = HeadGroupWidth + Columns(i).Width
 
                     If i = Columns.Count - 1 Then
                         x += Columns(i).Width
                         g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
                         If Columns(i).HeadGroupName <> "" Then
-                            rect.X = x - TempHeadGroup
+                            rect.X = x - HeadGroupWidth
                             rect.Y = y
-                            rect.Width = TempHeadGroup
+                            rect.Width = HeadGroupWidth
                             rect.Height = Me._HeadHeight
                             g.DrawString(Columns(i).HeadGroupName, Me._TextFont, Brushes.Black, rect, sf)
                         End If
@@ -981,13 +981,13 @@ Namespace ReportObjects
                             x += Columns(i).Width
                             g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
 
-                            rect.X = x - TempHeadGroup
+                            rect.X = x - HeadGroupWidth
                             rect.Y = y
-                            rect.Width = TempHeadGroup
+                            rect.Width = HeadGroupWidth
                             rect.Height = Me._HeadHeight
                             g.DrawString(Columns(i).HeadGroupName, Me._TextFont, Brushes.Black, rect, sf)
 
-                            TempHeadGroup = 0
+                            HeadGroupWidth = 0
                         Else
                             x += Columns(i).Width
                         End If
@@ -998,7 +998,7 @@ Namespace ReportObjects
 
             x = Me._rectangle.Left
 
-            If ExistsNullHead Then
+            If HasHeadGroups Then
                 y += Me._HeadHeight
                 g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
             End If
@@ -1010,7 +1010,7 @@ Namespace ReportObjects
                 rect.X = x - Columns(i).Width
                 rect.Width = Columns(i).Width
 
-                If (ExistsNullHead And Columns(i).HeadGroupName = "") Then
+                If (HasHeadGroups And Columns(i).HeadGroupName = "") Then
                     rect.Height = Me._HeadHeight * 2
                     rect.Y = y - Me._HeadHeight
                 Else
@@ -1037,7 +1037,7 @@ Namespace ReportObjects
             sf.LineAlignment = StringAlignment.Near
 
             Dim tHeadHeight As Single = Me.HeadHeight
-            If ExistsNullHead Then tHeadHeight += Me.HeadHeight
+            If HasHeadGroups Then tHeadHeight += Me.HeadHeight
 
             ' Rows that fit below the header, rounded down. Example: Height 100, two-band header
             ' 12, RowHeight 6 gives 88 / 6 = 14.67, so 14 rows.
