@@ -557,24 +557,24 @@ Namespace ReportObjects
         End Sub
 
         ''' <summary>
-        ''' Cellx is an untyped Object because it may hold a String, a parameter value or a DataRow
+        ''' CellValue is an untyped Object because it may hold a String, a parameter value or a DataRow
         ''' cell. For TextType.表格数据 the text is "table.column". Only the first data row is read.
-        ''' With no rows, or a null in that cell, Cellx stays Nothing, CStr turns that into an empty
+        ''' With no rows, or a null in that cell, CellValue stays Nothing, CStr turns that into an empty
         ''' string, and nothing visible is printed.
         ''' </summary>
         Friend Overrides Function Draw(ByVal g As Graphics) As Boolean
             Dim FontBrush As Brush = New SolidBrush(_FontColor)
-            Dim Cellx
+            Dim CellValue
             Select Case _Type
                 Case TextType.文本
-                    Cellx = _Text
+                    CellValue = _Text
                 Case TextType.参数
-                    Cellx = Report.ReportParameters(_Text)
+                    CellValue = Report.ReportParameters(_Text)
                 Case TextType.表格数据
-                    Dim Txts As String() = _Text.Split(CChar("."))
-                    Dim Table As DataTable = Report.DataSource.Tables(Txts(0))
-                    If Table.Rows.Count > 0 AndAlso Not IsDBNull(Table.Rows(0)(Txts(1))) Then
-                        Cellx = Table.Rows(0)(Txts(1))
+                    Dim Names As String() = _Text.Split(CChar("."))
+                    Dim Table As DataTable = Report.DataSource.Tables(Names(0))
+                    If Table.Rows.Count > 0 AndAlso Not IsDBNull(Table.Rows(0)(Names(1))) Then
+                        CellValue = Table.Rows(0)(Names(1))
                     End If
             End Select
             ' A value that fails to convert or format (for example, a number too large for
@@ -584,15 +584,15 @@ Namespace ReportObjects
             ' The numeric test runs before the date test, so any value that parses as a number
             ' gets number formatting. Example: "12.5" with ValueFormat "0.00" prints "12.50". An
             ' empty ValueFormat gives the general format.
-            If IsNumeric(Cellx) Then
-                Cellx = CDec(Cellx).ToString(_ValueFormat)
+            If IsNumeric(CellValue) Then
+                CellValue = CDec(CellValue).ToString(_ValueFormat)
             Else
-                If IsDate(Cellx) Then
-                    Cellx = CDate(Cellx).ToString(_ValueFormat)
+                If IsDate(CellValue) Then
+                    CellValue = CDate(CellValue).ToString(_ValueFormat)
                 End If
             End If
             On Error GoTo 0
-            g.DrawString(CStr(Cellx), _TextFont, FontBrush, _rectangle, _StringFormat)
+            g.DrawString(CStr(CellValue), _TextFont, FontBrush, _rectangle, _StringFormat)
             FontBrush.Dispose()
         End Function
 
