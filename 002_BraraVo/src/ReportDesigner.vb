@@ -9,7 +9,7 @@ Public Class ReportDesigner
     ''' <summary>
     ''' Root tree node; its direct children are the report objects.
     ''' </summary>
-    Private onode As TreeNode
+    Private RootNode As TreeNode
     Private DA As DrawArea
     ''' <summary>
     ''' True only between a selection made on the drawing area and the AfterSelect it triggers;
@@ -51,10 +51,10 @@ Public Class ReportDesigner
     ''' shape, so keep the order.
     ''' </summary>
     Private Sub AddNodes()
-        onode = New TreeNode("报表对象设置")
-        onode.ImageIndex = -1
-        onode.SelectedImageIndex = -1
-        TV.Nodes.Add(onode)
+        RootNode = New TreeNode("报表对象设置")
+        RootNode.ImageIndex = -1
+        RootNode.SelectedImageIndex = -1
+        TV.Nodes.Add(RootNode)
 
         For i As Integer = 0 To Report.ReportObjects.Count - 1
             Dim cn As New TreeNode(Report.ReportObjects(i).Name)
@@ -107,7 +107,7 @@ Public Class ReportDesigner
                 cn.SelectedImageIndex = -1
             End If
 
-            onode.Nodes.Add(cn)
+            RootNode.Nodes.Add(cn)
         Next
         TV.ExpandAll()
     End Sub
@@ -124,12 +124,12 @@ Public Class ReportDesigner
             TV.SelectedNode = Nothing
             PG.SelectedObject = Nothing
         ElseIf Report.ReportObjects.SelectionCount = 1 Then
-            For Each i As TreeNode In onode.Nodes
+            For Each node As TreeNode In RootNode.Nodes
                 ' The flag is set before SelectedNode because assigning it raises AfterSelect at
                 ' once. The handler then sees the flag and leaves the drawing area's own selection
                 ' alone instead of clearing it and selecting again. A node that is already
                 ' selected raises no AfterSelect, so the flag is set only for a new node.
-                If i.Tag Is Item Then IsDrawAreaActiveSelected = TV.SelectedNode IsNot i : TV.SelectedNode = i : Exit For
+                If node.Tag Is Item Then IsDrawAreaActiveSelected = TV.SelectedNode IsNot node : TV.SelectedNode = node : Exit For
             Next
         End If
     End Sub
@@ -232,7 +232,7 @@ Public Class ReportDesigner
     Private Sub OnAddItem(ByVal Item As ReportObjects.ReportObject)
         Dim NewNode As New TreeNode(Item.Name)
         NewNode.Tag = Item
-        onode.Nodes.Insert(0, NewNode)
+        RootNode.Nodes.Insert(0, NewNode)
         If Item.GetType Is GetType(Table) Then
             Dim NewNode2 As TreeNode
             NewNode2 = New TreeNode("表格列")
@@ -323,9 +323,9 @@ Public Class ReportDesigner
             CType(MI.Tag, BraraVo.ReportObjects.TableRowGroup).StatColumns.Add(StatColumn)
             Dim cn2 As New TreeNode(StatColumn.MapName)
             cn2.Tag = StatColumn
-            For Each i As TreeNode In TV.SelectedNode.Nodes(1).Nodes
-                If i.Tag Is MI.Tag Then
-                    i.Nodes.Add(cn2)
+            For Each node As TreeNode In TV.SelectedNode.Nodes(1).Nodes
+                If node.Tag Is MI.Tag Then
+                    node.Nodes.Add(cn2)
                     Exit For
                 End If
             Next
@@ -368,25 +368,25 @@ Public Class ReportDesigner
     ''' </summary>
     Private Sub MoveTableColumn(ByVal s As Object, ByVal e As System.EventArgs)
         Dim MI As ToolStripMenuItem = CType(s, ToolStripMenuItem)
-        Dim cNode As TreeNode = TV.SelectedNode.Parent
-        Dim nNode As TreeNode = TV.SelectedNode
-        Dim Index As Integer = nNode.Index
+        Dim ColumnsNode As TreeNode = TV.SelectedNode.Parent
+        Dim ColumnNode As TreeNode = TV.SelectedNode
+        Dim Index As Integer = ColumnNode.Index
 
         If MI.Text = "上移" Then
             If Index <> 0 Then
-                cNode.Nodes.Remove(nNode)
-                cNode.Nodes.Insert(Index - 1, nNode)
+                ColumnsNode.Nodes.Remove(ColumnNode)
+                ColumnsNode.Nodes.Insert(Index - 1, ColumnNode)
                 ' Removing the node can move the tree selection, so the moved node is selected
                 ' again.
-                TV.SelectedNode = nNode
-                CType(cNode.Tag, BraraVo.ReportObjects.TableColumnCollection).MoveUp(CType(nNode.Tag, TableColumn))
+                TV.SelectedNode = ColumnNode
+                CType(ColumnsNode.Tag, BraraVo.ReportObjects.TableColumnCollection).MoveUp(CType(ColumnNode.Tag, TableColumn))
             End If
         Else
-            If Index <> cNode.Nodes.Count - 1 Then
-                cNode.Nodes.Remove(nNode)
-                cNode.Nodes.Insert(Index + 1, nNode)
-                TV.SelectedNode = nNode
-                CType(cNode.Tag, BraraVo.ReportObjects.TableColumnCollection).MoveDown(CType(nNode.Tag, TableColumn))
+            If Index <> ColumnsNode.Nodes.Count - 1 Then
+                ColumnsNode.Nodes.Remove(ColumnNode)
+                ColumnsNode.Nodes.Insert(Index + 1, ColumnNode)
+                TV.SelectedNode = ColumnNode
+                CType(ColumnsNode.Tag, BraraVo.ReportObjects.TableColumnCollection).MoveDown(CType(ColumnNode.Tag, TableColumn))
             End If
         End If
     End Sub
@@ -409,7 +409,7 @@ Public Class ReportDesigner
     End Sub
 
 
-    Private Sub ToolStripButton3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton7.Click
+    Private Sub ToolStripButton7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton7.Click
         Dim d As New PrintPreviewDialog
         d.Document = Report.Document
         d.ShowDialog()
@@ -418,11 +418,11 @@ Public Class ReportDesigner
     Private Sub OpenPropertyDialog(ByVal sender As Object, ByVal e As EventArgs)
         Dim MI As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
         If MI.Tag.GetType Is GetType(ReportObjects.Text) Then
-            Dim I As ReportObjects.Text = CType(MI.Tag, ReportObjects.Text)
+            Dim T As ReportObjects.Text = CType(MI.Tag, ReportObjects.Text)
             Dim d As New PropertyText
-            d.NameTB.Text = I.Name
+            d.NameTB.Text = T.Name
             d.BindCBX.DataSource = [Enum].GetNames(GetType(TextType))
-            d.BindCBX.Text = I.Type.ToString
+            d.BindCBX.Text = T.Type.ToString
             Dim ch As New Hashtable
             ' Only the keys are listed. Hashtable does not keep insertion order, so the list can
             ' come out in a different order than written here. Add throws on a duplicate key, so
@@ -431,14 +431,14 @@ Public Class ReportDesigner
             For Each de As DictionaryEntry In ch
                 d.FormatCBX.Items.Add(de.Key)
             Next
-            d.AllowWrapCB.Checked = I.TextWrap
-            d.ContentTB.Text = I.Content
-            d.FontTB.Text = I.TextFont.ToString
-            d.FontTB.Tag = I.TextFont
-            d.ForeColorTB.BackColor = I.FontColor
-            d.WidthTB.Text = I.Width.ToString
-            d.HeightTB.Text = I.Height.ToString
-            Select Case I.Alignment
+            d.AllowWrapCB.Checked = T.TextWrap
+            d.ContentTB.Text = T.Content
+            d.FontTB.Text = T.TextFont.ToString
+            d.FontTB.Tag = T.TextFont
+            d.ForeColorTB.BackColor = T.FontColor
+            d.WidthTB.Text = T.Width.ToString
+            d.HeightTB.Text = T.Height.ToString
+            Select Case T.Alignment
                 Case StringAlignment.Near
                     d.AlineCBX.Text = "居左"
                 Case StringAlignment.Center
@@ -446,7 +446,7 @@ Public Class ReportDesigner
                 Case StringAlignment.Far
                     d.AlineCBX.Text = "居右"
             End Select
-            Select Case I.LineAlignment
+            Select Case T.LineAlignment
                 Case StringAlignment.Near
                     d.LineAlignCBX.Text = "居上"
                 Case StringAlignment.Center
@@ -456,52 +456,52 @@ Public Class ReportDesigner
             End Select
 
             If d.ShowDialog = DialogResult.OK Then
-                I.Name = d.NameTB.Text
-                TV.SelectedNode.Text = I.Name
-                I.Content = d.ContentTB.Text
+                T.Name = d.NameTB.Text
+                TV.SelectedNode.Text = T.Name
+                T.Content = d.ContentTB.Text
                 ' A size is taken only when its box holds a number. Enum.Parse throws unless the
                 ' text is a TextType name.
-                If IsNumeric(d.WidthTB.Text) Then I.Width = CSng(d.WidthTB.Text)
-                If IsNumeric(d.HeightTB.Text) Then I.Height = CSng(d.HeightTB.Text)
-                I.Type = [Enum].Parse(GetType(TextType), d.BindCBX.Text)
-                I.TextWrap = d.AllowWrapCB.Checked
-                I.TextFont = CType(d.FontTB.Tag, Font)
-                I.FontColor = d.ForeColorTB.BackColor
+                If IsNumeric(d.WidthTB.Text) Then T.Width = CSng(d.WidthTB.Text)
+                If IsNumeric(d.HeightTB.Text) Then T.Height = CSng(d.HeightTB.Text)
+                T.Type = [Enum].Parse(GetType(TextType), d.BindCBX.Text)
+                T.TextWrap = d.AllowWrapCB.Checked
+                T.TextFont = CType(d.FontTB.Tag, Font)
+                T.FontColor = d.ForeColorTB.BackColor
                 ' Text outside the three labels leaves the alignment as it was.
                 Select Case d.AlineCBX.Text
-                    Case "居左" : I.Alignment = StringAlignment.Near
-                    Case "居中" : I.Alignment = StringAlignment.Center
-                    Case "居右" : I.Alignment = StringAlignment.Far
+                    Case "居左" : T.Alignment = StringAlignment.Near
+                    Case "居中" : T.Alignment = StringAlignment.Center
+                    Case "居右" : T.Alignment = StringAlignment.Far
                 End Select
                 Select Case d.LineAlignCBX.Text
-                    Case "居上" : I.LineAlignment = StringAlignment.Near
-                    Case "居中" : I.LineAlignment = StringAlignment.Center
-                    Case "居下" : I.LineAlignment = StringAlignment.Far
+                    Case "居上" : T.LineAlignment = StringAlignment.Near
+                    Case "居中" : T.LineAlignment = StringAlignment.Center
+                    Case "居下" : T.LineAlignment = StringAlignment.Far
                 End Select
                 DA.Refresh()
             End If
         ElseIf MI.Tag.GetType Is GetType(Table) Then
-            Dim I As PropertyTable = New PropertyTable
-            I.Table = CType(CType(MI.Tag, Table).Clone, Table)
-            If I.ShowDialog = DialogResult.OK Then
+            Dim d As PropertyTable = New PropertyTable
+            d.Table = CType(CType(MI.Tag, Table).Clone, Table)
+            If d.ShowDialog = DialogResult.OK Then
                 ' The dialog edited a copy; its values go back into the report's own table and
                 ' columns, which the tree nodes hold. A size is taken only when its box holds a
                 ' number.
                 Dim T As Table = CType(MI.Tag, Table)
-                T.Name = I.NameTB.Text
+                T.Name = d.NameTB.Text
                 TV.SelectedNode.Text = T.Name
-                T.MapName = I.MapCBX.Text
-                If IsNumeric(I.WidthTB.Text) Then T.Width = CSng(I.WidthTB.Text)
-                If IsNumeric(I.HeightTB.Text) Then T.Height = CSng(I.HeightTB.Text)
-                If IsNumeric(I.HeadHeightTB.Text) Then T.HeadHeight = CSng(I.HeadHeightTB.Text)
-                If IsNumeric(I.RowHeightTB.Text) Then T.RowHeight = CSng(I.RowHeightTB.Text)
-                If IsNumeric(I.BorderWidthTB.Text) Then T.BorderWidth = CSng(I.BorderWidthTB.Text)
-                T.BorderColor = I.BorderColorTB.BackColor
-                T.AutoFillBlankRow = I.AllowFillBlankRowCB.Checked
+                T.MapName = d.MapCBX.Text
+                If IsNumeric(d.WidthTB.Text) Then T.Width = CSng(d.WidthTB.Text)
+                If IsNumeric(d.HeightTB.Text) Then T.Height = CSng(d.HeightTB.Text)
+                If IsNumeric(d.HeadHeightTB.Text) Then T.HeadHeight = CSng(d.HeadHeightTB.Text)
+                If IsNumeric(d.RowHeightTB.Text) Then T.RowHeight = CSng(d.RowHeightTB.Text)
+                If IsNumeric(d.BorderWidthTB.Text) Then T.BorderWidth = CSng(d.BorderWidthTB.Text)
+                T.BorderColor = d.BorderColorTB.BackColor
+                T.AutoFillBlankRow = d.AllowFillBlankRowCB.Checked
                 For c As Integer = 0 To T.Columns.Count - 1
-                    T.Columns(c).HeadText = I.Table.Columns(c).HeadText
-                    T.Columns(c).HeadGroupName = I.Table.Columns(c).HeadGroupName
-                    T.Columns(c).Width = I.Table.Columns(c).Width
+                    T.Columns(c).HeadText = d.Table.Columns(c).HeadText
+                    T.Columns(c).HeadGroupName = d.Table.Columns(c).HeadGroupName
+                    T.Columns(c).Width = d.Table.Columns(c).Width
                 Next
                 DA.Refresh()
             End If
