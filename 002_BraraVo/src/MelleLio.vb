@@ -186,12 +186,12 @@ Public Class MelleLio
         _StyleXML("MelleLio").AppendChild(PageBodyNode)
 
         ' ChildNodes
-        Dim Vobj As ReportObject
-        For Each Vobj In ReportObjects
+        Dim Item As ReportObject
+        For Each Item In ReportObjects
             ' The element name is the runtime class name, which must match the Case labels
             ' InputStyle reads back, such as Text or Table.
-            Element = _StyleXML.CreateNode(XmlNodeType.Element, Vobj.GetType.Name, "")
-            Vobj.OutputStyle(Element)
+            Element = _StyleXML.CreateNode(XmlNodeType.Element, Item.GetType.Name, "")
+            Item.OutputStyle(Element)
             PageBodyNode.AppendChild(Element)
         Next
         _StyleXML.Save(FileName)
@@ -199,12 +199,12 @@ Public Class MelleLio
     Private Sub SettingPrinter(ByVal ps As XmlNode)
         ' Boolean.Parse accepts the True/False text that OutputStyle writes.
         _PrintDocument.DefaultPageSettings.Landscape = Boolean.Parse(ps("LandScape").InnerText)
-        Dim pp As String = ps("PaperKind").InnerText
+        Dim PaperName As String = ps("PaperKind").InnerText
         Dim hasPaper As Boolean = False
         For Each p As System.Drawing.Printing.PaperSize In _PrintDocument.PrinterSettings.PaperSizes
             ' No Exit For, so if several sizes share the name the last one wins; with no match a
             ' custom size is built from the stored width and height.
-            If pp = p.PaperName Then
+            If PaperName = p.PaperName Then
                 _PrintDocument.DefaultPageSettings.PaperSize = p
                 hasPaper = True
             End If
