@@ -111,8 +111,7 @@ Namespace ReportObjects
         ''' <returns>Returns empty pointf.</returns>
         Public Overridable Function GetHandle(ByVal handleNumber As Integer) As PointF
             ' With no handles, the origin is returned for any handle number.
-            Dim pointf As New PointF(0, 0)
-            Return pointf
+            Return New PointF(0, 0)
         End Function
 
 
@@ -125,8 +124,7 @@ Namespace ReportObjects
             Dim pointf As PointF = GetHandle(handleNumber)
             ' This is a 2 by 2 square centred on the handle. A handle at (10, 5) gives a square at
             ' (9, 4) with width 2 and height 2, in the same units as the handle.
-            Dim rectanglef As New RectangleF(pointf.X - 1, pointf.Y - 1, 2, 2)
-            Return rectanglef
+            Return New RectangleF(pointf.X - 1, pointf.Y - 1, 2, 2)
         End Function
 
 

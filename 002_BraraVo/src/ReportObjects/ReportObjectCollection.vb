@@ -147,9 +147,8 @@ Namespace ReportObjects
         ''' <param name="g">The graphics context to draw to.</param>
         Public Sub DesignDraw(ByVal g As Graphics)
             ' draw in the reverse order of our add sequence.
-            Dim lastIndex As Integer = List.Count - 1
             Dim ReportObject As ReportObject
-            Dim i As Integer = lastIndex
+            Dim i As Integer = List.Count - 1
             While i >= 0
                 ReportObject = CType(List(i), ReportObject)
                 ReportObject.DesignDraw(g)
@@ -207,10 +206,9 @@ Namespace ReportObjects
         ''' <returns>Whether objects were successfully removed.</returns>
         Public Function DeleteSelection() As Boolean
             Dim DidDelete As Boolean = False
-            Dim maxIndex As Integer = List.Count
             ' Removing from the end keeps RemoveAt from shifting items that have not been visited
             ' yet.
-            Dim i As Integer = maxIndex - 1
+            Dim i As Integer = List.Count - 1
             While i >= 0
                 ' List(i) is typed as Object, so Selected is resolved at run time.
                 If (CBool(List(i).Selected)) Then
