@@ -230,19 +230,18 @@ Namespace ReportObjects
             Dim y As Single = Me._rectangle.Y
 
             ' The border width is given in points and converted for drawing: 1 pt = 25.4 / 72,
-            ' about 0.353 mm. Horizontal lines reach Line / 2 past each edge so the corners close
+            ' about 0.353 mm. Horizontal lines reach LineWidth / 2 past each edge so the corners close
             ' over the vertical lines.
-            Dim Line As Single = UnitConvert.PointToMM(Me._BorderWidth)
-            Dim GridSpace As Single = UnitConvert.PointToMM(Me._GridSpace)
+            Dim LineWidth As Single = UnitConvert.PointToMM(Me._BorderWidth)
 
-            Dim pen As New Pen(Me._FontColor, Line)
+            Dim pen As New Pen(Me._FontColor, LineWidth)
             Dim sf As New StringFormat
             Dim rect As New RectangleF(0, 0, 0, 0)
 
             Dim i As Integer
 
             '绘制表头上部横线段
-            g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+            g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
             g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
 
             sf.Alignment = StringAlignment.Center
@@ -339,7 +338,7 @@ Namespace ReportObjects
             y += Me._HeadHeight
 
             '绘制表头下部横线段
-            g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+            g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
 
             sf.Alignment = StringAlignment.Near
             sf.LineAlignment = StringAlignment.Near
@@ -347,7 +346,7 @@ Namespace ReportObjects
             Dim row, column As Integer
             Dim RowHeight As Single
 
-            Dim rownum As Integer
+            Dim startRow As Integer
             Dim pagefull As Boolean = False
 
             Dim rs As DataTable
@@ -359,9 +358,9 @@ Namespace ReportObjects
             If rs Is Nothing Then Return pagefull
 
             If Me.RowGroups.Count = 0 Then  '如果没有分组
-                rownum = CurrentRowIndex    '初始化分页标志变量
+                startRow = CurrentRowIndex    '初始化分页标志变量
 
-                For row = rownum To rs.Rows.Count - 1
+                For row = startRow To rs.Rows.Count - 1
 
                     ' The row height is the larger of RowHeight and the measured text height of
                     ' each wrapping column, measured at that column's width. Columns without
@@ -380,7 +379,7 @@ Namespace ReportObjects
                     ' of the next page. Example: with Y = 20, Height = 100 and the header ending
                     ' at y = 26, a 6-high row fits while y + 6 - 20 <= 100, that is up to y = 114.
                     ' The first row of a page is drawn even when taller, so a page always moves on.
-                    If row > rownum AndAlso y + RowHeight - _rectangle.Y > _rectangle.Height Then    '加上一行的高度超出数据区，就换页
+                    If row > startRow AndAlso y + RowHeight - _rectangle.Y > _rectangle.Height Then    '加上一行的高度超出数据区，就换页
                         pagefull = True
                         Exit For
                     End If
@@ -430,7 +429,7 @@ Namespace ReportObjects
 
                     x = Me._rectangle.Left
                     y = y + RowHeight
-                    g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                    g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
 
                     ' Advances to the next row, or back to 0 after the last one, so
                     ' CurrentRowIndex always names the next undrawn row.
@@ -455,7 +454,7 @@ Namespace ReportObjects
                             Next
                             x = Me._rectangle.Left
                             y = y + Me._RowHeight
-                            g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                            g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
                         End While
                     End If
                 End If
@@ -477,8 +476,8 @@ Namespace ReportObjects
                 Next
                 ds.Sort = ds_sort
 
-                rownum = CurrentRowIndex
-                For row = rownum To ds.Count - 1
+                startRow = CurrentRowIndex
+                For row = startRow To ds.Count - 1
                     ' The changed level and the levels inside it get a footer and a heading.
                     Dim changed As Integer = ChangedGroup(ds, row)
 
@@ -494,7 +493,7 @@ Namespace ReportObjects
                     ' and, after the last row, every footer. The first row of a page is drawn whatever
                     ' it needs, so a page always moves the table on.
                     '如果加上一行的高度后超出数据区，则返回页数已满标忮
-                    If row > rownum AndAlso y + RowHeight + _RowHeight * ((RowGroups.Count - changed) * 2 + If(row = ds.Count - 1, RowGroups.Count, 0)) - _rectangle.Y > _rectangle.Height Then
+                    If row > startRow AndAlso y + RowHeight + _RowHeight * ((RowGroups.Count - changed) * 2 + If(row = ds.Count - 1, RowGroups.Count, 0)) - _rectangle.Y > _rectangle.Height Then
                         pagefull = True
 
                         Exit For
@@ -519,7 +518,7 @@ Namespace ReportObjects
                             g.DrawString(indent + ds(row).Item(RowGroups(groupColumn).MapName).ToString, _TextFont, Brushes.Black, rect, sf)
 
                             y = y + _RowHeight
-                            g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                            g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
                         Next
                     Else
                         ' Footers are drawn and their totals reset before the current row is added
@@ -584,7 +583,7 @@ Namespace ReportObjects
                                 Next
 
                                 y = y + _RowHeight
-                                g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                                g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
                             End If
                         Next
                         ' Headings for changed groups are drawn outermost first, after the
@@ -610,7 +609,7 @@ Namespace ReportObjects
                                 g.DrawString(indent + ds(row).Item(RowGroups(groupColumn).MapName).ToString, _TextFont, Brushes.Black, rect, sf)
 
                                 y = y + _RowHeight
-                                g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                                g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
                             End If
                         Next
                     End If
@@ -662,7 +661,7 @@ Namespace ReportObjects
 
                     x = Me._rectangle.Left
                     y += RowHeight
-                    g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                    g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
 
                     '===== last row before print footer so we calculate it as a special case 
                     If CurrentRowIndex = ds.Count - 1 Then
@@ -714,7 +713,7 @@ Namespace ReportObjects
                             Next
 
                             y = y + _RowHeight
-                            g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                            g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
                         Next
                         CurrentRowIndex = 0
                     Else
@@ -733,7 +732,7 @@ Namespace ReportObjects
                             Next
                             x = Me._rectangle.Left
                             y = y + Me._RowHeight
-                            g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                            g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
                         End While
                     End If
                 End If
@@ -938,17 +937,16 @@ Namespace ReportObjects
             Dim x As Single = Me._rectangle.Left
             Dim y As Single = Me._rectangle.Top
 
-            Dim Line As Single = UnitConvert.PointToMM(Me._BorderWidth)
-            Dim GridSpace As Single = UnitConvert.PointToMM(Me._GridSpace)
+            Dim LineWidth As Single = UnitConvert.PointToMM(Me._BorderWidth)
 
-            Dim pen As New Pen(Me._FontColor, Line)
+            Dim pen As New Pen(Me._FontColor, LineWidth)
             Dim sf As New StringFormat
             Dim rect As New RectangleF(0, 0, 0, 0)
 
             Dim i As Integer
 
             '绘制表头上部横线段
-            g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+            g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
             g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
 
             sf.Alignment = StringAlignment.Center
@@ -1031,7 +1029,7 @@ Namespace ReportObjects
             y += Me._HeadHeight
 
             '绘制表头下部横线段
-            g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+            g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
 
             sf.Alignment = StringAlignment.Near
             sf.LineAlignment = StringAlignment.Near
@@ -1052,11 +1050,11 @@ Namespace ReportObjects
             Dim row, column As Integer
             For group = 0 To RowGroups.Count - 1
                 g.DrawRectangle(pen, x, y, _rectangle.Width, _RowHeight)
-                Dim str As String = ""
+                Dim indent As String = ""
                 For i = 0 To group - 1
-                    str += "   "
+                    indent += "   "
                 Next
-                g.DrawString(str + "组：" + Me.RowGroups(group).MapName, Me._TextFont, Brushes.Black, New RectangleF(x, y, _rectangle.Width, _RowHeight), sf)
+                g.DrawString(indent + "组：" + Me.RowGroups(group).MapName, Me._TextFont, Brushes.Black, New RectangleF(x, y, _rectangle.Width, _RowHeight), sf)
                 y += _RowHeight
             Next
 
@@ -1074,7 +1072,7 @@ Namespace ReportObjects
                 Next
                 x = Me._rectangle.Left
                 y = y + Me.RowHeight
-                g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
             Next
 
             Dim groupStartX As Single = _rectangle.X
