@@ -43,7 +43,7 @@ Partial Class PropertyText
         Me.Label10 = New System.Windows.Forms.Label
         Me.Label9 = New System.Windows.Forms.Label
         Me.LineAlignCBX = New System.Windows.Forms.ComboBox
-        Me.AlineCBX = New System.Windows.Forms.ComboBox
+        Me.AlignCBX = New System.Windows.Forms.ComboBox
         Me.Label8 = New System.Windows.Forms.Label
         Me.Label7 = New System.Windows.Forms.Label
         Me.GroupBox4 = New System.Windows.Forms.GroupBox
@@ -227,7 +227,7 @@ Partial Class PropertyText
         Me.GroupBox3.Controls.Add(Me.Label10)
         Me.GroupBox3.Controls.Add(Me.Label9)
         Me.GroupBox3.Controls.Add(Me.LineAlignCBX)
-        Me.GroupBox3.Controls.Add(Me.AlineCBX)
+        Me.GroupBox3.Controls.Add(Me.AlignCBX)
         Me.GroupBox3.Controls.Add(Me.Label8)
         Me.GroupBox3.Controls.Add(Me.Label7)
         Me.GroupBox3.Location = New System.Drawing.Point(12, 249)
@@ -283,15 +283,15 @@ Partial Class PropertyText
         Me.LineAlignCBX.Size = New System.Drawing.Size(105, 20)
         Me.LineAlignCBX.TabIndex = 8
         '
-        'AlineCBX
+        'AlignCBX
         '
-        Me.AlineCBX.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.AlineCBX.FormattingEnabled = True
-        Me.AlineCBX.Items.AddRange(New Object() {"居左", "居中", "居右"})
-        Me.AlineCBX.Location = New System.Drawing.Point(81, 44)
-        Me.AlineCBX.Name = "AlineCBX"
-        Me.AlineCBX.Size = New System.Drawing.Size(105, 20)
-        Me.AlineCBX.TabIndex = 7
+        Me.AlignCBX.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.AlignCBX.FormattingEnabled = True
+        Me.AlignCBX.Items.AddRange(New Object() {"居左", "居中", "居右"})
+        Me.AlignCBX.Location = New System.Drawing.Point(81, 44)
+        Me.AlignCBX.Name = "AlignCBX"
+        Me.AlignCBX.Size = New System.Drawing.Size(105, 20)
+        Me.AlignCBX.TabIndex = 7
         '
         'Label8
         '
@@ -378,7 +378,7 @@ Partial Class PropertyText
     Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents Label8 As System.Windows.Forms.Label
-    Friend WithEvents AlineCBX As System.Windows.Forms.ComboBox
+    Friend WithEvents AlignCBX As System.Windows.Forms.ComboBox
     Friend WithEvents LineAlignCBX As System.Windows.Forms.ComboBox
     Friend WithEvents Label9 As System.Windows.Forms.Label
     Friend WithEvents Label10 As System.Windows.Forms.Label

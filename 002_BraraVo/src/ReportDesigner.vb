@@ -440,11 +440,11 @@ Public Class ReportDesigner
             d.HeightTB.Text = T.Height.ToString
             Select Case T.Alignment
                 Case StringAlignment.Near
-                    d.AlineCBX.Text = "居左"
+                    d.AlignCBX.Text = "居左"
                 Case StringAlignment.Center
-                    d.AlineCBX.Text = "居中"
+                    d.AlignCBX.Text = "居中"
                 Case StringAlignment.Far
-                    d.AlineCBX.Text = "居右"
+                    d.AlignCBX.Text = "居右"
             End Select
             Select Case T.LineAlignment
                 Case StringAlignment.Near
@@ -468,7 +468,7 @@ Public Class ReportDesigner
                 T.TextFont = CType(d.FontTB.Tag, Font)
                 T.FontColor = d.ForeColorTB.BackColor
                 ' Text outside the three labels leaves the alignment as it was.
-                Select Case d.AlineCBX.Text
+                Select Case d.AlignCBX.Text
                     Case "居左" : T.Alignment = StringAlignment.Near
                     Case "居中" : T.Alignment = StringAlignment.Center
                     Case "居右" : T.Alignment = StringAlignment.Far
