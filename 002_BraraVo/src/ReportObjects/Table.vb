@@ -344,7 +344,7 @@ Namespace ReportObjects
             sf.LineAlignment = StringAlignment.Near
 
             Dim row, column As Integer
-            Dim RowHeight As Single
+            Dim CurrentRowHeight As Single
 
             Dim startRow As Integer
             Dim pagefull As Boolean = False
@@ -365,12 +365,12 @@ Namespace ReportObjects
                     ' The row height is the larger of RowHeight and the measured text height of
                     ' each wrapping column, measured at that column's width. Columns without
                     ' RowLineWrap never make a row taller.
-                    RowHeight = Me._RowHeight
+                    CurrentRowHeight = Me._RowHeight
 
                     For column = 0 To Columns.Count - 1
                         If Columns(column).RowLineWrap = True Then
                             Dim newRowHeight As Single = g.MeasureString(rs.Rows(row)(Columns(column).MapName).ToString, _TextFont, Columns(column).Width, sf).Height
-                            If newRowHeight > RowHeight Then RowHeight = newRowHeight
+                            If newRowHeight > CurrentRowHeight Then CurrentRowHeight = newRowHeight
                         End If
                     Next
 
@@ -379,19 +379,19 @@ Namespace ReportObjects
                     ' of the next page. Example: with Y = 20, Height = 100 and the header ending
                     ' at y = 26, a 6-high row fits while y + 6 - 20 <= 100, that is up to y = 114.
                     ' The first row of a page is drawn even when taller, so a page always moves on.
-                    If row > startRow AndAlso y + RowHeight - _rectangle.Y > _rectangle.Height Then    '加上一行的高度超出数据区，就换页
+                    If row > startRow AndAlso y + CurrentRowHeight - _rectangle.Y > _rectangle.Height Then    '加上一行的高度超出数据区，就换页
                         pagefull = True
                         Exit For
                     End If
 
-                    g.DrawLine(pen, x, y, x, y + RowHeight)
+                    g.DrawLine(pen, x, y, x, y + CurrentRowHeight)
                     For column = 0 To Columns.Count - 1
                         x += Columns(column).Width
-                        g.DrawLine(pen, x, y, x, y + RowHeight)
+                        g.DrawLine(pen, x, y, x, y + CurrentRowHeight)
                         rect.X = x - Columns(column).Width
                         rect.Y = y
                         rect.Width = Columns(column).Width
-                        rect.Height = RowHeight
+                        rect.Height = CurrentRowHeight
                         sf.Alignment = Columns(column).RowAlignment
                         sf.LineAlignment = Columns(column).RowLineAlignment
 
@@ -428,7 +428,7 @@ Namespace ReportObjects
                     Next
 
                     x = Me._rectangle.Left
-                    y = y + RowHeight
+                    y = y + CurrentRowHeight
                     g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
 
                     ' Advances to the next row, or back to 0 after the last one, so
@@ -481,11 +481,11 @@ Namespace ReportObjects
                     ' The changed level and the levels inside it get a footer and a heading.
                     Dim changed As Integer = ChangedGroup(ds, row)
 
-                    RowHeight = Me._RowHeight
+                    CurrentRowHeight = Me._RowHeight
                     For column = 0 To Columns.Count - 1
                         If Columns(column).RowLineWrap = True Then
                             Dim newRowHeight As Single = g.MeasureString(ds(row).Item(Columns(column).MapName).ToString, _TextFont, Columns(column).Width, sf).Height
-                            If newRowHeight > RowHeight Then RowHeight = newRowHeight
+                            If newRowHeight > CurrentRowHeight Then CurrentRowHeight = newRowHeight
                         End If
                     Next
 
@@ -493,7 +493,7 @@ Namespace ReportObjects
                     ' and, after the last row, every footer. The first row of a page is drawn whatever
                     ' it needs, so a page always moves the table on.
                     '如果加上一行的高度后超出数据区，则返回页数已满标忮
-                    If row > startRow AndAlso y + RowHeight + _RowHeight * ((RowGroups.Count - changed) * 2 + If(row = ds.Count - 1, RowGroups.Count, 0)) - _rectangle.Y > _rectangle.Height Then
+                    If row > startRow AndAlso y + CurrentRowHeight + _RowHeight * ((RowGroups.Count - changed) * 2 + If(row = ds.Count - 1, RowGroups.Count, 0)) - _rectangle.Y > _rectangle.Height Then
                         pagefull = True
 
                         Exit For
@@ -625,14 +625,14 @@ Namespace ReportObjects
                     Next
                     '====Add statistic values calculate end
                     '====Draw Fields
-                    g.DrawLine(pen, x, y, x, y + RowHeight)
+                    g.DrawLine(pen, x, y, x, y + CurrentRowHeight)
                     For column = 0 To Columns.Count - 1
                         x += Columns(column).Width
-                        g.DrawLine(pen, x, y, x, y + RowHeight)
+                        g.DrawLine(pen, x, y, x, y + CurrentRowHeight)
                         rect.X = x - Columns(column).Width
                         rect.Y = y
                         rect.Width = Columns(column).Width
-                        rect.Height = RowHeight
+                        rect.Height = CurrentRowHeight
                         sf.Alignment = Columns(column).RowAlignment
                         sf.LineAlignment = Columns(column).RowLineAlignment
 
@@ -660,7 +660,7 @@ Namespace ReportObjects
                     Next
 
                     x = Me._rectangle.Left
-                    y += RowHeight
+                    y += CurrentRowHeight
                     g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
 
                     '===== last row before print footer so we calculate it as a special case 
