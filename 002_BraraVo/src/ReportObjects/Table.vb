@@ -230,30 +230,29 @@ Namespace ReportObjects
             Dim y As Single = Me._rectangle.Y
 
             ' The border width is given in points and converted for drawing: 1 pt = 25.4 / 72,
-            ' about 0.353 mm. Horizontal lines reach Line / 2 past each edge so the corners close
+            ' about 0.353 mm. Horizontal lines reach LineWidth / 2 past each edge so the corners close
             ' over the vertical lines.
-            Dim Line As Single = UnitConvert.PointToMM(Me._BorderWidth)
-            Dim GridSpace As Single = UnitConvert.PointToMM(Me._GridSpace)
+            Dim LineWidth As Single = UnitConvert.PointToMM(Me._BorderWidth)
 
-            Dim pen As New Pen(Me._FontColor, Line)
+            Dim pen As New Pen(Me._FontColor, LineWidth)
             Dim sf As New StringFormat
             Dim rect As New RectangleF(0, 0, 0, 0)
 
             Dim i As Integer
 
             '绘制表头上部横线段
-            g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+            g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
             g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
 
             sf.Alignment = StringAlignment.Center
             sf.LineAlignment = StringAlignment.Center
 
-            Dim TempHeadGroup As Single = 0
+            Dim HeadGroupWidth As Single = 0
             ' Set True when any column has a group name. The header then takes two HeadHeight
             ' bands: group headings in the first and column headings in the second.
-            Dim ExistsNullHead As Boolean = False
+            Dim HasHeadGroups As Boolean = False
 
-            ' Neighbouring columns with the same group name share one heading. TempHeadGroup adds
+            ' Neighbouring columns with the same group name share one heading. HeadGroupWidth adds
             ' up their widths until the next column's name differs, and the name is then centred
             ' over that span. Example: widths 20 and 30 in one group give a 50-wide heading
             ' starting at x - 50. Only adjacent columns merge, and no divider is drawn inside a
@@ -264,16 +263,16 @@ Namespace ReportObjects
                     x += Columns(i).Width
                     g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
                 Else
-                    ExistsNullHead = True
-                    TempHeadGroup = TempHeadGroup + Columns(i).Width
+                    HasHeadGroups = True
+                    HeadGroupWidth = HeadGroupWidth + Columns(i).Width
 
                     If i = Columns.Count - 1 Then
                         x += Columns(i).Width
                         g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
                         If Columns(i).HeadGroupName <> "" Then
-                            rect.X = x - TempHeadGroup
+                            rect.X = x - HeadGroupWidth
                             rect.Y = y
-                            rect.Width = TempHeadGroup
+                            rect.Width = HeadGroupWidth
                             rect.Height = Me._HeadHeight
                             g.DrawString(Columns(i).HeadGroupName, Me._TextFont, Brushes.Black, rect, sf)
                         End If
@@ -282,13 +281,13 @@ Namespace ReportObjects
                             x += Columns(i).Width
                             g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
 
-                            rect.X = x - TempHeadGroup
+                            rect.X = x - HeadGroupWidth
                             rect.Y = y
-                            rect.Width = TempHeadGroup
+                            rect.Width = HeadGroupWidth
                             rect.Height = Me._HeadHeight
                             g.DrawString(Columns(i).HeadGroupName, Me._TextFont, Brushes.Black, rect, sf)
 
-                            TempHeadGroup = 0
+                            HeadGroupWidth = 0
                         Else
                             x += Columns(i).Width
                         End If
@@ -301,7 +300,7 @@ Namespace ReportObjects
 
             ' The second band starts here. Its left border is drawn separately because the loop
             ' below draws only right-hand dividers.
-            If ExistsNullHead Then
+            If HasHeadGroups Then
                 y += Me._HeadHeight
                 g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
             End If
@@ -315,7 +314,7 @@ Namespace ReportObjects
 
                 ' A column without a group name has no line between the two bands, so its heading
                 ' is centred over both bands, starting one band higher.
-                If (ExistsNullHead And Columns(i).HeadGroupName = "") Then
+                If (HasHeadGroups And Columns(i).HeadGroupName = "") Then
                     rect.Height = Me._HeadHeight * 2
                     rect.Y = y - Me._HeadHeight
                 Else
@@ -339,15 +338,15 @@ Namespace ReportObjects
             y += Me._HeadHeight
 
             '绘制表头下部横线段
-            g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+            g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
 
             sf.Alignment = StringAlignment.Near
             sf.LineAlignment = StringAlignment.Near
 
             Dim row, column As Integer
-            Dim RowHeight As Single
+            Dim CurrentRowHeight As Single
 
-            Dim rownum As Integer
+            Dim startRow As Integer
             Dim pagefull As Boolean = False
 
             Dim rs As DataTable
@@ -359,19 +358,19 @@ Namespace ReportObjects
             If rs Is Nothing Then Return pagefull
 
             If Me.RowGroups.Count = 0 Then  '如果没有分组
-                rownum = CurrentRowIndex    '初始化分页标志变量
+                startRow = CurrentRowIndex    '初始化分页标志变量
 
-                For row = rownum To rs.Rows.Count - 1
+                For row = startRow To rs.Rows.Count - 1
 
                     ' The row height is the larger of RowHeight and the measured text height of
                     ' each wrapping column, measured at that column's width. Columns without
                     ' RowLineWrap never make a row taller.
-                    RowHeight = Me._RowHeight
+                    CurrentRowHeight = Me._RowHeight
 
                     For column = 0 To Columns.Count - 1
                         If Columns(column).RowLineWrap = True Then
                             Dim newRowHeight As Single = g.MeasureString(rs.Rows(row)(Columns(column).MapName).ToString, _TextFont, Columns(column).Width, sf).Height
-                            If newRowHeight > RowHeight Then RowHeight = newRowHeight
+                            If newRowHeight > CurrentRowHeight Then CurrentRowHeight = newRowHeight
                         End If
                     Next
 
@@ -380,19 +379,19 @@ Namespace ReportObjects
                     ' of the next page. Example: with Y = 20, Height = 100 and the header ending
                     ' at y = 26, a 6-high row fits while y + 6 - 20 <= 100, that is up to y = 114.
                     ' The first row of a page is drawn even when taller, so a page always moves on.
-                    If row > rownum AndAlso y + RowHeight - _rectangle.Y > _rectangle.Height Then    '加上一行的高度超出数据区，就换页
+                    If row > startRow AndAlso y + CurrentRowHeight - _rectangle.Y > _rectangle.Height Then    '加上一行的高度超出数据区，就换页
                         pagefull = True
                         Exit For
                     End If
 
-                    g.DrawLine(pen, x, y, x, y + RowHeight)
+                    g.DrawLine(pen, x, y, x, y + CurrentRowHeight)
                     For column = 0 To Columns.Count - 1
                         x += Columns(column).Width
-                        g.DrawLine(pen, x, y, x, y + RowHeight)
+                        g.DrawLine(pen, x, y, x, y + CurrentRowHeight)
                         rect.X = x - Columns(column).Width
                         rect.Y = y
                         rect.Width = Columns(column).Width
-                        rect.Height = RowHeight
+                        rect.Height = CurrentRowHeight
                         sf.Alignment = Columns(column).RowAlignment
                         sf.LineAlignment = Columns(column).RowLineAlignment
 
@@ -429,8 +428,8 @@ Namespace ReportObjects
                     Next
 
                     x = Me._rectangle.Left
-                    y = y + RowHeight
-                    g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                    y = y + CurrentRowHeight
+                    g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
 
                     ' Advances to the next row, or back to 0 after the last one, so
                     ' CurrentRowIndex always names the next undrawn row.
@@ -455,7 +454,7 @@ Namespace ReportObjects
                             Next
                             x = Me._rectangle.Left
                             y = y + Me._RowHeight
-                            g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                            g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
                         End While
                     End If
                 End If
@@ -477,16 +476,16 @@ Namespace ReportObjects
                 Next
                 ds.Sort = ds_sort
 
-                rownum = CurrentRowIndex
-                For row = rownum To ds.Count - 1
+                startRow = CurrentRowIndex
+                For row = startRow To ds.Count - 1
                     ' The changed level and the levels inside it get a footer and a heading.
                     Dim changed As Integer = ChangedGroup(ds, row)
 
-                    RowHeight = Me._RowHeight
+                    CurrentRowHeight = Me._RowHeight
                     For column = 0 To Columns.Count - 1
                         If Columns(column).RowLineWrap = True Then
                             Dim newRowHeight As Single = g.MeasureString(ds(row).Item(Columns(column).MapName).ToString, _TextFont, Columns(column).Width, sf).Height
-                            If newRowHeight > RowHeight Then RowHeight = newRowHeight
+                            If newRowHeight > CurrentRowHeight Then CurrentRowHeight = newRowHeight
                         End If
                     Next
 
@@ -494,7 +493,7 @@ Namespace ReportObjects
                     ' and, after the last row, every footer. The first row of a page is drawn whatever
                     ' it needs, so a page always moves the table on.
                     '如果加上一行的高度后超出数据区，则返回页数已满标忮
-                    If row > rownum AndAlso y + RowHeight + _RowHeight * ((RowGroups.Count - changed) * 2 + If(row = ds.Count - 1, RowGroups.Count, 0)) - _rectangle.Y > _rectangle.Height Then
+                    If row > startRow AndAlso y + CurrentRowHeight + _RowHeight * ((RowGroups.Count - changed) * 2 + If(row = ds.Count - 1, RowGroups.Count, 0)) - _rectangle.Y > _rectangle.Height Then
                         pagefull = True
 
                         Exit For
@@ -512,14 +511,14 @@ Namespace ReportObjects
                             rect.Y = y
                             rect.Width = _rectangle.Width
                             rect.Height = _RowHeight
-                            Dim tt_group_level As String = ""
+                            Dim indent As String = ""
                             For groupCol = 0 To groupColumn - 1
-                                tt_group_level += "   "
+                                indent += "   "
                             Next
-                            g.DrawString(tt_group_level + ds(row).Item(RowGroups(groupColumn).MapName).ToString, _TextFont, Brushes.Black, rect, sf)
+                            g.DrawString(indent + ds(row).Item(RowGroups(groupColumn).MapName).ToString, _TextFont, Brushes.Black, rect, sf)
 
                             y = y + _RowHeight
-                            g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                            g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
                         Next
                     Else
                         ' Footers are drawn and their totals reset before the current row is added
@@ -584,7 +583,7 @@ Namespace ReportObjects
                                 Next
 
                                 y = y + _RowHeight
-                                g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                                g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
                             End If
                         Next
                         ' Headings for changed groups are drawn outermost first, after the
@@ -602,15 +601,15 @@ Namespace ReportObjects
                                 sf.Alignment = StringAlignment.Near
                                 sf.LineAlignment = StringAlignment.Near
 
-                                Dim tt_group_level As String = ""
+                                Dim indent As String = ""
                                 For groupCol = 0 To groupColumn - 1
-                                    tt_group_level += "   "
+                                    indent += "   "
                                 Next
 
-                                g.DrawString(tt_group_level + ds(row).Item(RowGroups(groupColumn).MapName).ToString, _TextFont, Brushes.Black, rect, sf)
+                                g.DrawString(indent + ds(row).Item(RowGroups(groupColumn).MapName).ToString, _TextFont, Brushes.Black, rect, sf)
 
                                 y = y + _RowHeight
-                                g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                                g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
                             End If
                         Next
                     End If
@@ -626,14 +625,14 @@ Namespace ReportObjects
                     Next
                     '====Add statistic values calculate end
                     '====Draw Fields
-                    g.DrawLine(pen, x, y, x, y + RowHeight)
+                    g.DrawLine(pen, x, y, x, y + CurrentRowHeight)
                     For column = 0 To Columns.Count - 1
                         x += Columns(column).Width
-                        g.DrawLine(pen, x, y, x, y + RowHeight)
+                        g.DrawLine(pen, x, y, x, y + CurrentRowHeight)
                         rect.X = x - Columns(column).Width
                         rect.Y = y
                         rect.Width = Columns(column).Width
-                        rect.Height = RowHeight
+                        rect.Height = CurrentRowHeight
                         sf.Alignment = Columns(column).RowAlignment
                         sf.LineAlignment = Columns(column).RowLineAlignment
 
@@ -661,8 +660,8 @@ Namespace ReportObjects
                     Next
 
                     x = Me._rectangle.Left
-                    y += RowHeight
-                    g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                    y += CurrentRowHeight
+                    g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
 
                     '===== last row before print footer so we calculate it as a special case 
                     If CurrentRowIndex = ds.Count - 1 Then
@@ -714,7 +713,7 @@ Namespace ReportObjects
                             Next
 
                             y = y + _RowHeight
-                            g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                            g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
                         Next
                         CurrentRowIndex = 0
                     Else
@@ -733,7 +732,7 @@ Namespace ReportObjects
                             Next
                             x = Me._rectangle.Left
                             y = y + Me._RowHeight
-                            g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                            g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
                         End While
                     End If
                 End If
@@ -755,11 +754,11 @@ Namespace ReportObjects
             ' Load the object's properties.
 
             Dim elem As XmlElement
-            Dim elem1 As XmlElement
-            Dim elem2 As XmlElement
-            Dim Columns As TableColumn
-            Dim RowGroups As TableRowGroup
-            Dim StatColumns As TableRowGroupStatColumn
+            Dim groupElem As XmlElement
+            Dim statElem As XmlElement
+            Dim Column As TableColumn
+            Dim RowGroup As TableRowGroup
+            Dim StatColumn As TableRowGroupStatColumn
 
             Name = Element.Attributes("Name").InnerText
             _MapName = Element.Attributes("MapName").InnerText
@@ -776,37 +775,37 @@ Namespace ReportObjects
             ' Each column added here goes through OnAddTableColumn, so once columns exist the
             ' Width read above is replaced by the sum of the column widths.
             For Each elem In Element("Columns").ChildNodes
-                Columns = New TableColumn
-                Columns.MapName = elem.Attributes("MapName").InnerText
-                Columns.HeadText = elem.Attributes("HeadText").InnerText
-                Columns.ValueFormat = elem.Attributes("ValueFormat").InnerText
-                Columns.HeadGroupName = elem.Attributes("HeadGroupName").InnerText
+                Column = New TableColumn
+                Column.MapName = elem.Attributes("MapName").InnerText
+                Column.HeadText = elem.Attributes("HeadText").InnerText
+                Column.ValueFormat = elem.Attributes("ValueFormat").InnerText
+                Column.HeadGroupName = elem.Attributes("HeadGroupName").InnerText
                 ' The enum text must match the names ToString wrote, or Parse throws.
-                Columns.HeadGroupStyle = TableColumnHeadGroupStyle.Parse(Columns.HeadGroupStyle.GetType, elem.Attributes("HeadGroupStyle").InnerText)
-                Columns.Width = elem.Attributes("Width").InnerText
-                Columns.HeadAlignment = System.Drawing.StringAlignment.Parse(Columns.HeadAlignment.GetType, elem.Attributes("HeadAlignment").InnerText)
-                Columns.HeadLineAlignment = System.Drawing.StringAlignment.Parse(Columns.HeadLineAlignment.GetType, elem.Attributes("HeadLineAlignment").InnerText)
-                Columns.HeadLineWrap = elem.Attributes("HeadLineWrap").InnerText
-                Columns.RowAlignment = System.Drawing.StringAlignment.Parse(Columns.RowAlignment.GetType, elem.Attributes("RowAlignment").InnerText)
-                Columns.RowLineAlignment = System.Drawing.StringAlignment.Parse(Columns.RowLineAlignment.GetType, elem.Attributes("RowLineAlignment").InnerText)
-                Columns.RowLineWrap = elem.Attributes("RowLineWrap").InnerText
-                Me.Columns.Add(Columns)
+                Column.HeadGroupStyle = TableColumnHeadGroupStyle.Parse(Column.HeadGroupStyle.GetType, elem.Attributes("HeadGroupStyle").InnerText)
+                Column.Width = elem.Attributes("Width").InnerText
+                Column.HeadAlignment = System.Drawing.StringAlignment.Parse(Column.HeadAlignment.GetType, elem.Attributes("HeadAlignment").InnerText)
+                Column.HeadLineAlignment = System.Drawing.StringAlignment.Parse(Column.HeadLineAlignment.GetType, elem.Attributes("HeadLineAlignment").InnerText)
+                Column.HeadLineWrap = elem.Attributes("HeadLineWrap").InnerText
+                Column.RowAlignment = System.Drawing.StringAlignment.Parse(Column.RowAlignment.GetType, elem.Attributes("RowAlignment").InnerText)
+                Column.RowLineAlignment = System.Drawing.StringAlignment.Parse(Column.RowLineAlignment.GetType, elem.Attributes("RowLineAlignment").InnerText)
+                Column.RowLineWrap = elem.Attributes("RowLineWrap").InnerText
+                Me.Columns.Add(Column)
             Next
 
-            For Each elem1 In Element("RowGroups").ChildNodes
-                RowGroups = New TableRowGroup
-                RowGroups.MapName = elem1.Attributes("MapName").InnerText
-                RowGroups.Sort = elem1.Attributes("Sort").InnerText
-                RowGroups.GroupHead = elem1.Attributes("GroupHead").InnerText
-                RowGroups.GroupFoot = elem1.Attributes("GroupFoot").InnerText
-                Me.RowGroups.Add(RowGroups)
+            For Each groupElem In Element("RowGroups").ChildNodes
+                RowGroup = New TableRowGroup
+                RowGroup.MapName = groupElem.Attributes("MapName").InnerText
+                RowGroup.Sort = groupElem.Attributes("Sort").InnerText
+                RowGroup.GroupHead = groupElem.Attributes("GroupHead").InnerText
+                RowGroup.GroupFoot = groupElem.Attributes("GroupFoot").InnerText
+                Me.RowGroups.Add(RowGroup)
 
                 ' Every child element of a RowGroup is read as a stat column, whatever its name.
-                For Each elem2 In elem1.ChildNodes
-                    StatColumns = New TableRowGroupStatColumn
-                    StatColumns.MapName = elem2.Attributes("MapName").InnerText
-                    StatColumns.StatType = TableRowGroupStatType.Parse(StatColumns.StatType.GetType, elem2.Attributes("StatType").InnerText)
-                    RowGroups.StatColumns.Add(StatColumns)
+                For Each statElem In groupElem.ChildNodes
+                    StatColumn = New TableRowGroupStatColumn
+                    StatColumn.MapName = statElem.Attributes("MapName").InnerText
+                    StatColumn.StatType = TableRowGroupStatType.Parse(StatColumn.StatType.GetType, statElem.Attributes("StatType").InnerText)
+                    RowGroup.StatColumns.Add(StatColumn)
                 Next
             Next
         End Function
@@ -938,24 +937,23 @@ Namespace ReportObjects
             Dim x As Single = Me._rectangle.Left
             Dim y As Single = Me._rectangle.Top
 
-            Dim Line As Single = UnitConvert.PointToMM(Me._BorderWidth)
-            Dim GridSpace As Single = UnitConvert.PointToMM(Me._GridSpace)
+            Dim LineWidth As Single = UnitConvert.PointToMM(Me._BorderWidth)
 
-            Dim pen As New Pen(Me._FontColor, Line)
+            Dim pen As New Pen(Me._FontColor, LineWidth)
             Dim sf As New StringFormat
             Dim rect As New RectangleF(0, 0, 0, 0)
 
             Dim i As Integer
 
             '绘制表头上部横线段
-            g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+            g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
             g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
 
             sf.Alignment = StringAlignment.Center
             sf.LineAlignment = StringAlignment.Center
 
-            Dim TempHeadGroup As Single = 0
-            Dim ExistsNullHead As Boolean = False
+            Dim HeadGroupWidth As Single = 0
+            Dim HasHeadGroups As Boolean = False
 
             For i = 0 To Columns.Count - 1
                 '如果表头列组名为空，不画表头，只画边界。否则画表头和边界
@@ -963,16 +961,16 @@ Namespace ReportObjects
                     x += Columns(i).Width
                     g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
                 Else
-                    ExistsNullHead = True
-                    TempHeadGroup = TempHeadGroup + Columns(i).Width
+                    HasHeadGroups = True
+                    HeadGroupWidth = HeadGroupWidth + Columns(i).Width
 
                     If i = Columns.Count - 1 Then
                         x += Columns(i).Width
                         g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
                         If Columns(i).HeadGroupName <> "" Then
-                            rect.X = x - TempHeadGroup
+                            rect.X = x - HeadGroupWidth
                             rect.Y = y
-                            rect.Width = TempHeadGroup
+                            rect.Width = HeadGroupWidth
                             rect.Height = Me._HeadHeight
                             g.DrawString(Columns(i).HeadGroupName, Me._TextFont, Brushes.Black, rect, sf)
                         End If
@@ -981,13 +979,13 @@ Namespace ReportObjects
                             x += Columns(i).Width
                             g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
 
-                            rect.X = x - TempHeadGroup
+                            rect.X = x - HeadGroupWidth
                             rect.Y = y
-                            rect.Width = TempHeadGroup
+                            rect.Width = HeadGroupWidth
                             rect.Height = Me._HeadHeight
                             g.DrawString(Columns(i).HeadGroupName, Me._TextFont, Brushes.Black, rect, sf)
 
-                            TempHeadGroup = 0
+                            HeadGroupWidth = 0
                         Else
                             x += Columns(i).Width
                         End If
@@ -998,7 +996,7 @@ Namespace ReportObjects
 
             x = Me._rectangle.Left
 
-            If ExistsNullHead Then
+            If HasHeadGroups Then
                 y += Me._HeadHeight
                 g.DrawLine(pen, x, y, x, y + Me._HeadHeight)
             End If
@@ -1010,7 +1008,7 @@ Namespace ReportObjects
                 rect.X = x - Columns(i).Width
                 rect.Width = Columns(i).Width
 
-                If (ExistsNullHead And Columns(i).HeadGroupName = "") Then
+                If (HasHeadGroups And Columns(i).HeadGroupName = "") Then
                     rect.Height = Me._HeadHeight * 2
                     rect.Y = y - Me._HeadHeight
                 Else
@@ -1031,13 +1029,13 @@ Namespace ReportObjects
             y += Me._HeadHeight
 
             '绘制表头下部横线段
-            g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+            g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
 
             sf.Alignment = StringAlignment.Near
             sf.LineAlignment = StringAlignment.Near
 
             Dim tHeadHeight As Single = Me.HeadHeight
-            If ExistsNullHead Then tHeadHeight += Me.HeadHeight
+            If HasHeadGroups Then tHeadHeight += Me.HeadHeight
 
             ' Rows that fit below the header, rounded down. Example: Height 100, two-band header
             ' 12, RowHeight 6 gives 88 / 6 = 14.67, so 14 rows.
@@ -1052,11 +1050,11 @@ Namespace ReportObjects
             Dim row, column As Integer
             For group = 0 To RowGroups.Count - 1
                 g.DrawRectangle(pen, x, y, _rectangle.Width, _RowHeight)
-                Dim str As String = ""
+                Dim indent As String = ""
                 For i = 0 To group - 1
-                    str += "   "
+                    indent += "   "
                 Next
-                g.DrawString(str + "组：" + Me.RowGroups(group).MapName, Me._TextFont, Brushes.Black, New RectangleF(x, y, _rectangle.Width, _RowHeight), sf)
+                g.DrawString(indent + "组：" + Me.RowGroups(group).MapName, Me._TextFont, Brushes.Black, New RectangleF(x, y, _rectangle.Width, _RowHeight), sf)
                 y += _RowHeight
             Next
 
@@ -1074,7 +1072,7 @@ Namespace ReportObjects
                 Next
                 x = Me._rectangle.Left
                 y = y + Me.RowHeight
-                g.DrawLine(pen, x - Line / 2, y, x + Me.Width + Line / 2, y)
+                g.DrawLine(pen, x - LineWidth / 2, y, x + Me.Width + LineWidth / 2, y)
             Next
 
             Dim groupStartX As Single = _rectangle.X
