@@ -4,11 +4,7 @@ using System.ComponentModel.Design;
 using System.Windows.Forms;
 using System.Windows.Forms.Design;
 using System.Runtime.InteropServices;
-
-using BraraVo.Forms.Design;
 #endregion
-
-namespace BraraVo.Forms.Design { internal interface IImageListAccessor { ImageList GetImageList(); } }
 
 namespace BraraVo.Calendars
 {

@@ -1,0 +1,3 @@
+using System.Windows.Forms;
+
+namespace BraraVo.Forms.Design { internal interface IImageListAccessor { ImageList GetImageList(); } }
