@@ -119,8 +119,8 @@ namespace BraraVo.Calendars {
 						float sz = rl - rl/4.5f;
 						float cx = rect.X+rect.Width/2f;
 						float cy = rect.Y+rect.Height/2f;
-						float aX = 0.5f * rl;
-						float bX = 0.5f * sz;
+						float aX = sin30 * rl;
+						float bX = sin30 * sz;
 						float aY = cos30 * rl;
 						float bY = cos30 * sz;
 						g.FillPie(brush,rect,0,360);
@@ -180,11 +180,11 @@ namespace BraraVo.Calendars {
 			return (int)ts.TotalDays;
 		}
 		internal static int ToSec(DateTime dt) {
-			TimeSpan DH = dt - ScrollZero;
-			long DHry = (long)DH.TotalSeconds;
-			if(DHry < int.MinValue) return int.MinValue;
-			if(DHry > int.MaxValue) return int.MaxValue;
-			return (int)DHry;
+			TimeSpan span = dt - ScrollZero;
+			long seconds = (long)span.TotalSeconds;
+			if(seconds < int.MinValue) return int.MinValue;
+			if(seconds > int.MaxValue) return int.MaxValue;
+			return (int)seconds;
 		}
 		internal static int ToSec(TimeSpan ts) {
 			return (int)ts.TotalSeconds;
