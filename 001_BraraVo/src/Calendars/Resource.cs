@@ -362,8 +362,7 @@ namespace BraraVo.Calendars
                     else
                     {
                         tpars = constPars1;
-                        object[] p = { res.Text };
-                        opars = p;
+                        opars = new object[] { res.Text };
                     }
 
                     ConstructorInfo ci = typeof(Resource).GetConstructor(tpars);

@@ -19,10 +19,8 @@ namespace BraraVo.Calendars {
 			private static readonly Type[] constPars1;
 			private static readonly Type[] constPars2;
 			static Converter() {
-				Type[] pars1 = {typeof(string)};
-				constPars1 = pars1;
-				Type[] pars2 = { typeof(string),typeof(int) };
-				constPars2 = pars2;
+				constPars1 = new Type[] {typeof(string)};
+				constPars2 = new Type[] { typeof(string),typeof(int) };
 			}
 			public Converter() {
 			}
@@ -37,13 +35,11 @@ namespace BraraVo.Calendars {
 					ResourceItem rsItem = (ResourceItem)value;
 					if(rsItem.ImageIndex == -1) {
 						constPars = constPars1;
-						object[] pars1 = { rsItem.Text };
-						pars = pars1;
+						pars = new object[] { rsItem.Text };
 					}
 					else {
 						constPars = constPars2;
-						object[] pars2 = { rsItem.Text,rsItem.ImageIndex };
-						pars = pars2;
+						pars = new object[] { rsItem.Text,rsItem.ImageIndex };
 					}
 					ConstructorInfo ci = typeof(ResourceItem).GetConstructor(constPars);
 					return new InstanceDescriptor(ci,pars,true);

@@ -814,8 +814,6 @@ namespace BraraVo.Calendars
         /// <returns>Value of 'true' indicates that serialization is required.</returns>
         public bool ShouldSerializeEnableEditInPlace()
         {
-            Control Parent = this.Parent;
-
             return !(Parent is RootCalendar) && !EnableEditInPlace;
         }
 

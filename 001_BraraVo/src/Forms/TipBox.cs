@@ -21,7 +21,6 @@ namespace BraraVo.Forms {
 			}
 			protected override void OnPaint(PaintEventArgs e) {
 				base.OnPaint(e);
-				bool sel = GetStyle(ControlStyles.Selectable);
 				e.Graphics.DrawRectangle(SystemPens.InfoText, 0, 0, Width - 1, Height - 1);
 				e.Graphics.DrawString(Text,Font,SystemBrushes.WindowText ,new Rectangle(1,2,Width-2,Height-4));
 			}
@@ -31,9 +30,9 @@ namespace BraraVo.Forms {
 					Font = tipBox.font;
 					Location = tipBox.rt.Location;
 					SizeF size = g.MeasureString(Text, Font, Math.Max(tipBox.rt.Width, 100));
-					SizeF size_ex = size.ToSize();
-					Width = Math.Max((int)size_ex.Width + 5, tipBox.rt.Width);
-					Height = Math.Max((int)size_ex.Height + 5, tipBox.rt.Height);
+					SizeF roundedSize = size.ToSize();
+					Width = Math.Max((int)roundedSize.Width + 5, tipBox.rt.Width);
+					Height = Math.Max((int)roundedSize.Height + 5, tipBox.rt.Height);
 					Rectangle rt = Bounds;
 					Rectangle sc = SystemInformation.VirtualScreen;
 					if(rt.Left < sc.Left)
