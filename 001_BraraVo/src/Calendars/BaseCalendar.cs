@@ -125,11 +125,11 @@ namespace BraraVo.Calendars
             }
             if (!this.AllowOverlap)
             {
-                foreach (Appointment appointment in ap.Linked)
+                foreach (Appointment linked in ap.Linked)
                 {
-                    foreach (Appointment appointment2 in base.Appointments)
+                    foreach (Appointment other in base.Appointments)
                     {
-                        if (((appointment == appointment2) || ((base.Resources.Count != 0) && (appointment.ResourceIndex != appointment2.ResourceIndex))) || !BaseCalendar.intersected(appointment, appointment2))
+                        if (((linked == other) || ((base.Resources.Count != 0) && (linked.ResourceIndex != other.ResourceIndex))) || !BaseCalendar.intersected(linked, other))
                         {
                             continue;
                         }
@@ -183,9 +183,8 @@ namespace BraraVo.Calendars
 
         internal virtual void getHScrollMargin(out int x1, out int x2)
         {
-            int x3 = 0;
-            x2 = x3;
-            x1 = x3;
+            x2 = 0;
+            x1 = 0;
         }
 
         private Appointment getSelected()
@@ -201,7 +200,7 @@ namespace BraraVo.Calendars
         {
             DateTime begin = this.SelectedDateBegin;
             DateTime end = this.SelectedDateEnd;
-            bool flag = this.growEnd;
+            bool newGrowEnd = this.growEnd;
             if (this.growEnd)
             {
                 end += ts;
@@ -212,7 +211,7 @@ namespace BraraVo.Calendars
             }
             if (begin >= end)
             {
-                flag = !flag;
+                newGrowEnd = !newGrowEnd;
                 if (ts < TimeSpan.Zero)
                 {
                     ts = ts.Negate();
@@ -220,14 +219,14 @@ namespace BraraVo.Calendars
                 begin -= ts;
                 end += ts;
             }
-            this.updateSelection(begin, end, resourceIdx, flag, true);
+            this.updateSelection(begin, end, resourceIdx, newGrowEnd, true);
         }
 
         private void growTo(DateTime dt, TimeSpan step, int resourceIdx)
         {
             DateTime begin = this.SelectedDateBegin;
             DateTime end = this.SelectedDateEnd;
-            bool flag = this.growEnd;
+            bool newGrowEnd = this.growEnd;
             if (this.growEnd)
             {
                 end = dt + step;
@@ -238,23 +237,23 @@ namespace BraraVo.Calendars
             }
             if (begin >= end)
             {
-                flag = !flag;
+                newGrowEnd = !newGrowEnd;
                 dt = end;
                 end = begin + step;
                 begin = dt - step;
             }
-            this.updateSelection(begin, end, resourceIdx, flag, true);
+            this.updateSelection(begin, end, resourceIdx, newGrowEnd, true);
         }
 
         public virtual Appointment HitAppointmentTest(Point pt)
         {
-            Rectangle[] rectangleArray;
+            Rectangle[] rects;
             foreach (Appointment appointment in base.Appointments)
             {
-                rectangleArray = this.GetAppointmentRectangles(appointment);
-                for (int i = 0; i < rectangleArray.Length; i++)
+                rects = this.GetAppointmentRectangles(appointment);
+                for (int i = 0; i < rects.Length; i++)
                 {
-                    if (rectangleArray[i].Contains(pt))
+                    if (rects[i].Contains(pt))
                     {
                         return appointment;
                     }
@@ -268,9 +267,9 @@ namespace BraraVo.Calendars
             return BaseCalendar.intersected(ap1.dateStart, ap1.dateStop, ap2.dateStart, ap2.dateStop);
         }
 
-        internal static bool intersected(DateTime aform, DateTime ato, Appointment ap)
+        internal static bool intersected(DateTime afrom, DateTime ato, Appointment ap)
         {
-            return BaseCalendar.intersected(aform, ato, ap.dateStart, ap.dateStop);
+            return BaseCalendar.intersected(afrom, ato, ap.dateStart, ap.dateStop);
         }
 
         internal static bool intersected(DateTime afrom, DateTime ato, DateTime bfrom, DateTime bto)
@@ -289,7 +288,7 @@ namespace BraraVo.Calendars
             int index = base.Appointments.IndexOf(args.SecondAppointment);
             if (!args.Cancel && (index >= 0))
             {
-                bool flag = (index > 0) && base.Appointments[index - 1].LinkWithNext;
+                bool previousLinked = (index > 0) && base.Appointments[index - 1].LinkWithNext;
                 if (args.Appointment.dateStop == args.SecondAppointment.dateStart)
                 {
                     args.Appointment.DateEnd = args.SecondAppointment.DateEnd;
@@ -299,7 +298,7 @@ namespace BraraVo.Calendars
                     args.Appointment.DateBegin = args.SecondAppointment.DateBegin;
                 }
                 base.Appointments.Remove(args.SecondAppointment);
-                if (flag)
+                if (previousLinked)
                 {
                     base.Appointments[index - 1].LinkWithNext = true;
                 }
@@ -379,11 +378,11 @@ namespace BraraVo.Calendars
         {
             Appointment[] linked = ap1.Linked;
             MergeAppointmentsEventArgs args = null;
-            foreach (Appointment appointment2 in base.Appointments)
+            foreach (Appointment other in base.Appointments)
             {
-                if (((ap1.ResourceIndex == appointment2.ResourceIndex) && (ap1 != appointment2)) && (before ? (ap1.dateStart == appointment2.dateStop) : (ap1.dateStop == appointment2.dateStart)))
+                if (((ap1.ResourceIndex == other.ResourceIndex) && (ap1 != other)) && (before ? (ap1.dateStart == other.dateStop) : (ap1.dateStop == other.dateStart)))
                 {
-                    args = new MergeAppointmentsEventArgs(ap1, appointment2, Array.IndexOf<Appointment>(linked, appointment2) < 0);
+                    args = new MergeAppointmentsEventArgs(ap1, other, Array.IndexOf<Appointment>(linked, other) < 0);
                     if (!args.Cancel)
                     {
                         break;
@@ -660,8 +659,8 @@ namespace BraraVo.Calendars
             base.OnMouseWheel(e);
             if (this.vScroll != null)
             {
-                int num = (-e.Delta * SystemInformation.MouseWheelScrollLines) / 120;
-                int value = this.vScroll.Value + (num * this.vScroll.SmallChange);
+                int lines = (-e.Delta * SystemInformation.MouseWheelScrollLines) / 120;
+                int value = this.vScroll.Value + (lines * this.vScroll.SmallChange);
                 value = Math.Max(value, this.vScroll.Minimum);
                 value = Math.Min(value, (this.vScroll.Maximum - this.vScroll.LargeChange) + this.vScroll.SmallChange);
                 this.vScroll.Value = value;
@@ -748,11 +747,10 @@ namespace BraraVo.Calendars
                 int x;
                 int width = this.ImageList.ImageSize.Width;
                 int y = textRt.Top + ((textRt.Height - this.ImageList.ImageSize.Height) / 2);
-                int[] numArray = imageIndexies;
-                for (int i = 0; i < numArray.Length; i++)
+                for (int i = 0; i < imageIndexies.Length; i++)
                 {
-                    int index = numArray[i];
-                    if ((textRt.Width - width) < 40)
+                    int index = imageIndexies[i];
+                    if ((textRt.Width - width) < requiredWidth)
                     {
                         break;
                     }
@@ -926,12 +924,12 @@ namespace BraraVo.Calendars
             Region clip = graphics.Clip;
             try
             {
-                using (Region region2 = clip.Clone())
+                using (Region region = clip.Clone())
                 {
                     using (Matrix matrix = transform.Clone())
                     {
-                        region2.Intersect(rect);
-                        graphics.Clip = region2;
+                        region.Intersect(rect);
+                        graphics.Clip = region;
                         matrix.Translate(rect.X, rect.Y);
                         graphics.Transform = matrix;
                         this.printInfo = new PrintInfo(rect);
@@ -953,13 +951,11 @@ namespace BraraVo.Calendars
 
         protected override bool ProcessDialogKey(Keys keyData)
         {
-            Keys keys;
             if (this.editAppointment != null)
             {
-                keys = keyData;
-                if (keys != Keys.Return)
+                if (keyData != Keys.Return)
                 {
-                    if (keys == Keys.Escape)
+                    if (keyData == Keys.Escape)
                     {
                         this.stopEdit(true);
                         return true;
@@ -971,19 +967,18 @@ namespace BraraVo.Calendars
                     return true;
                 }
             }
-            keys = keyData;
-            if (keys == Keys.Tab)
+            if (keyData == Keys.Tab)
             {
                 if (this.selectNext())
                 {
                     return true;
                 }
             }
-            else if (keys == Keys.Return)
+            else if (keyData == Keys.Return)
             {
                 this.OnDefault(EventArgs.Empty);
             }
-            else if ((keys == (Keys.Shift | Keys.Tab)) && this.selectPrevious())
+            else if ((keyData == (Keys.Shift | Keys.Tab)) && this.selectPrevious())
             {
                 return true;
             }
@@ -1016,19 +1011,19 @@ namespace BraraVo.Calendars
             {
                 return;
             }
-            int num = ((this.vScroll != null) && !this.IsPrinting) ? this.VerticalScrollBarWidth : 0;
-            int num2 = ((this.hScroll != null) && !this.IsPrinting) ? this.HorizontalScrollBarHeight : 0;
+            int vScrollWidth = ((this.vScroll != null) && !this.IsPrinting) ? this.VerticalScrollBarWidth : 0;
+            int hScrollHeight = ((this.hScroll != null) && !this.IsPrinting) ? this.HorizontalScrollBarHeight : 0;
             int x = 0;
-            int num4 = 0;
-            this.getHScrollMargin(out x, out num4);
-            int num5 = ((this.InternalWidth - num) - x) - num4;
-            if ((num2 > 0) && (num5 > 0))
+            int rightMargin = 0;
+            this.getHScrollMargin(out x, out rightMargin);
+            int hScrollWidth = ((this.InternalWidth - vScrollWidth) - x) - rightMargin;
+            if ((hScrollHeight > 0) && (hScrollWidth > 0))
             {
-                this.hScroll.SetBounds(x, this.InternalHeight - num2, num5, num2);
+                this.hScroll.SetBounds(x, this.InternalHeight - hScrollHeight, hScrollWidth, hScrollHeight);
             }
-            if (num > 0)
+            if (vScrollWidth > 0)
             {
-                this.vScroll.SetBounds(this.InternalWidth - num, 0, num, this.InternalHeight - num2);
+                this.vScroll.SetBounds(this.InternalWidth - vScrollWidth, 0, vScrollWidth, this.InternalHeight - hScrollHeight);
             }
             if (withInit)
             {
@@ -1059,16 +1054,16 @@ namespace BraraVo.Calendars
                     return dt;
                 }
             }
-            int num = (int) this.minsResolution.TotalSeconds;
-            int num2 = up ? (num - 1) : 0;
-            return dt.Date.AddSeconds(((((int) dt.TimeOfDay.TotalSeconds) + num2) / num) * num);
+            int step = (int) this.minsResolution.TotalSeconds;
+            int roundUp = up ? (step - 1) : 0;
+            return dt.Date.AddSeconds(((((int) dt.TimeOfDay.TotalSeconds) + roundUp) / step) * step);
         }
 
         internal TimeSpan round(TimeSpan ts, bool up)
         {
-            int num = (int) this.minsResolution.TotalSeconds;
-            int num2 = up ? (num - 1) : 0;
-            return TimeSpan.FromSeconds(((((int) ts.TotalSeconds) + num2) / num) * num);
+            int step = (int) this.minsResolution.TotalSeconds;
+            int roundUp = up ? (step - 1) : 0;
+            return TimeSpan.FromSeconds(((((int) ts.TotalSeconds) + roundUp) / step) * step);
         }
 
         internal bool roundIntersected(Appointment ap1, Appointment ap2)
