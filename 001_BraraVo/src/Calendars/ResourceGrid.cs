@@ -198,14 +198,14 @@ namespace BraraVo.Calendars
                     break;
 			}
 
-            int m = 0;
+            int position = 0;
 
             for(int k = 0; k < FirstColumn; k++)
             {
-                m += this.Columns[k].Width + 1;
+                position += this.Columns[k].Width + 1;
             }
 
-            args.NewValue = m;
+            args.NewValue = position;
         }
 
 		#endregion
@@ -823,7 +823,7 @@ namespace BraraVo.Calendars
                                     int w = ImageList.ImageSize.Width;
                                     int yy = r.Top + (r.Height - ImageList.ImageSize.Height) / 2;
 
-                                    if(r.Width - w >= 40)
+                                    if(r.Width - w >= RootCalendar.requiredWidth)
                                     {
                                         int x;
 
@@ -881,11 +881,11 @@ namespace BraraVo.Calendars
 
                                         graphics.DrawString(text, Font, brush, r, format);
 
-                                        int measuredWidth, measuredHeight;
+                                        int charactersFitted, linesFilled;
 
-                                        graphics.MeasureString(text, Font, r.Size, format, out measuredWidth, out measuredHeight);
+                                        graphics.MeasureString(text, Font, r.Size, format, out charactersFitted, out linesFilled);
 
-                                        if(measuredWidth < text.Length)
+                                        if(charactersFitted < text.Length)
                                         {
                                             noFittedRes.Add(GetNoFitIndex(j, i), null);
                                         }
