@@ -207,7 +207,7 @@ namespace BraraVo.Calendars
       get
       {
         if (SelectedDateBegin.TimeOfDay == TimeSpan.Zero && SelectedDateEnd.TimeOfDay == TimeSpan.Zero)
-          return new TimeSpan(1, 0, 0, 0);
+          return OneDay;
         return minsResolution;
       }
     }
@@ -598,9 +598,9 @@ namespace BraraVo.Calendars
       if (gh != null && !gh.Appointment.AllDay && gh.Appointment.Selected)
       {
         if (gh.Begin)
-          pt.Y += 6;
+          pt.Y += MarkerWidth;
         else
-          pt.Y -= 6;
+          pt.Y -= MarkerWidth;
       }
       return true;
     }
@@ -935,8 +935,8 @@ namespace BraraVo.Calendars
       wrt.Height -= 1;
       if (ap.Selected)
       {
-        wrt.Y += 6;
-        wrt.Height -= 12;
+        wrt.Y += MarkerWidth;
+        wrt.Height -= 2 * MarkerWidth;
       }
       wrt.X += 7;
       wrt.Width -= 7;
@@ -950,10 +950,10 @@ namespace BraraVo.Calendars
       Rectangle[] rects = new Rectangle[this.calcFirstLastColumns(ap, out rs, out firstDate)];
       if (rects.Length > 0)
       {
-        DateTime n = ap.dateStart - this.FirstHourOfDay;
-        DateTime date11 = ap.dateStop - this.FirstHourOfDay;
-        int r1 = this.GetColumn(n.Date, ap.ResourceIndex);
-        int r2 = this.GetColumn(date11.Date, ap.ResourceIndex);
+        DateTime start = ap.dateStart - this.FirstHourOfDay;
+        DateTime stop = ap.dateStop - this.FirstHourOfDay;
+        int r1 = this.GetColumn(start.Date, ap.ResourceIndex);
+        int r2 = this.GetColumn(stop.Date, ap.ResourceIndex);
         Rectangle wr = this.GetRegionRectangle(DailyCalendar.Regions.HoursWorkspace);
         int ind = this.CurrentHours.IndexOf(ap);
         if (ind < 0)
@@ -961,12 +961,12 @@ namespace BraraVo.Calendars
         for (int m = 0; m < rects.Length; m++)
         {
           DateTime tm1 = firstDate.AddDays(m);
-          if (tm1 < n)
-            tm1 = n;
+          if (tm1 < start)
+            tm1 = start;
           TimeSpan ts1 = tm1.TimeOfDay;
           DateTime tm2 = firstDate.AddDays(m + 1);
-          if (tm2 > date11.AddMinutes(-1) + this.minsResolution)
-            tm2 = date11.AddMinutes(-1) + this.minsResolution;
+          if (tm2 > stop.AddMinutes(-1) + this.minsResolution)
+            tm2 = stop.AddMinutes(-1) + this.minsResolution;
           TimeSpan ts2 = tm2.TimeOfDay;
           if (ts2 == TimeSpan.Zero)
             ts2 = OneDay;
@@ -1001,12 +1001,12 @@ namespace BraraVo.Calendars
             {
               if (rs == r1 && (m != 0 || ts1 != TimeSpan.Zero))
               {
-                rt1.Y -= 6;
-                rt1.Height += 6;
+                rt1.Y -= MarkerWidth;
+                rt1.Height += MarkerWidth;
               }
               if (rs == r2)
               {
-                rt1.Height += 6;
+                rt1.Height += MarkerWidth;
               }
             }
           }
@@ -1826,9 +1826,9 @@ namespace BraraVo.Calendars
               int endHPoint = GetHourTopPoint(
                 lastInSpan && i == rects.Length - 1 ? ap.DateEnd.TimeOfDay :
                 FirstHourOfDay + OneDay);
-              graphics.FillRectangle(boardBrush, new Rectangle(rt.Left, begHPoint, 6, endHPoint - begHPoint));
+              graphics.FillRectangle(boardBrush, new Rectangle(rt.Left, begHPoint, MarkerWidth, endHPoint - begHPoint));
               graphics.DrawLine(p1, rt.Left, rt.Top, rt.Left, rt.Bottom);
-              graphics.DrawLine(p1, rt.Left + 6, rt.Top, rt.Left + 6, rt.Bottom);
+              graphics.DrawLine(p1, rt.Left + MarkerWidth, rt.Top, rt.Left + MarkerWidth, rt.Bottom);
               graphics.DrawLine(p1, rt.Left, begHPoint, rt.Left + MarkerWidth, begHPoint);
               graphics.DrawLine(p1, rt.Left, endHPoint, rt.Left + MarkerWidth, endHPoint);
               graphics.DrawLine(p1, rt.Left, rt.Top, rt.Left + MarkerWidth, rt.Top);
@@ -1890,9 +1890,8 @@ namespace BraraVo.Calendars
     #region Keyboard handling
     internal override bool processKey(KeyEventArgs e)
     {
-      Keys keyData = e.KeyData;
       int res;
-      switch (keyData)
+      switch (e.KeyData)
       {
         case Keys.Up:
         case Keys.Up | Keys.Shift:
@@ -1906,12 +1905,12 @@ namespace BraraVo.Calendars
         case Keys.Left:
         case Keys.Left | Keys.Shift:
           if (addColumnIndex(-1, out res))
-            moveCursor(e.Shift, new TimeSpan(-1, 0, 0, 0), this.cursorTime, res);
+            moveCursor(e.Shift, OneDay.Negate(), this.cursorTime, res);
           return true;
         case Keys.Right:
         case Keys.Right | Keys.Shift:
           if (addColumnIndex(1, out res))
-            moveCursor(e.Shift, new TimeSpan(1, 0, 0, 0), this.cursorTime, res);
+            moveCursor(e.Shift, OneDay, this.cursorTime, res);
           return true;
         case Keys.End | Keys.Control:
         case Keys.End | Keys.Control | Keys.Shift:
@@ -1953,12 +1952,12 @@ namespace BraraVo.Calendars
         {
           case Regions.HoursLabel:
           case Regions.HoursWorkspace:
-            TimeSpan tst = this.HitHourTest(pt);
-            if (tst == TimeSpan.MinValue)
+            TimeSpan hour = this.HitHourTest(pt);
+            if (hour == TimeSpan.MinValue)
               return;
             if (reg == DailyCalendar.Regions.HoursWorkspace)
               resInd = this.HitResourceTest(pt);
-            date = date + tst;
+            date = date + hour;
             timeSpan = minsResolution;
             break;
           case Regions.ResourcesLabel:
@@ -2212,8 +2211,8 @@ namespace BraraVo.Calendars
         if (prevText != null)
           g.DrawString(prevText, f2, foreBrush, 27,
             prevTop);
-        TimeSpan oFirstHour = FirstHour + CalendarTools.Mul(step, hourItemCount);
-        bool start2 = oFirstHour.Minutes == 0;
+        TimeSpan endHour = FirstHour + CalendarTools.Mul(step, hourItemCount);
+        bool start2 = endHour.Minutes == 0;
         g.DrawLine(p2, start2 ? 0 : 29,
           InternalHeight - 1, this.hoursLabelWidth - 5, InternalHeight - 1);
         if (paintBack)
@@ -2295,36 +2294,36 @@ namespace BraraVo.Calendars
               for (int i = 0; i < visc2; i++)
               {
                 TimeSpan tm = FirstHour + CalendarTools.Mul(tinc, i);
-                DateTime nextDay = date.Add(tm);
-                bool unused;
+                DateTime hourStart = date.Add(tm);
+                bool workHour;
                 if (rsInfo != null)
                 {
-                  unused = rsInfo.WorkHourBegin <= tm && tm < rsInfo.WorkHourEnd;
+                  workHour = rsInfo.WorkHourBegin <= tm && tm < rsInfo.WorkHourEnd;
                 }
                 else
                 {
-                  unused = args.WorkHourBegin <= tm && tm < args.WorkHourEnd;
+                  workHour = args.WorkHourBegin <= tm && tm < args.WorkHourEnd;
                 }
-                if (unused && args.FreeDay)
-                  unused = false;
+                if (workHour && args.FreeDay)
+                  workHour = false;
                 Rectangle rt2 = GetHourRectangle(tm, true, true);
                 rt2.Intersect(rt1);
-                bool p = true;
+                bool paint = true;
                 Brush theBrush = unusedBrush;
-                if (sp && SelectedDateBegin <= nextDay && nextDay < SelectedDateEnd
+                if (sp && SelectedDateBegin <= hourStart && hourStart < SelectedDateEnd
                     && res == SelectedResource)
                 {
                   theBrush = selectedBrush;
                 }
-                else if (usedBrush != null && (unused || hasInfo))
+                else if (usedBrush != null && (workHour || hasInfo))
                 {
                   theBrush = usedBrush;
                 }
-                else if (unused)
+                else if (workHour)
                 {
-                  p = false;
+                  paint = false;
                 }
-                if (p && paintBack && rt2.Width > 0)
+                if (paint && paintBack && rt2.Width > 0)
                   g.FillRectangle(theBrush, rt2);
               }
               for (int i = hourItemCount - 1; i >= 0; i--)
