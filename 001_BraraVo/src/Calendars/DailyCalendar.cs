@@ -798,7 +798,6 @@ namespace BraraVo.Calendars
 
     public Rectangle GetRegionRectangle(DailyCalendar.Regions region)
     {
-      Rectangle rt;
       switch (region)
       {
         case DailyCalendar.Regions.HoursLabel:
@@ -815,11 +814,10 @@ namespace BraraVo.Calendars
             Math.Max(0, this.clientWidth - this.hoursLabelWidth), this.labelHeight);
         case DailyCalendar.Regions.HoursWorkspace:
           int spaceHeight = this.hourItemCount * hourTaskHeight;
-          rt = new Rectangle(new Point(this.hoursLabelWidth,
+          return new Rectangle(new Point(this.hoursLabelWidth,
             this.InternalHeight - spaceHeight - this.HorizontalScrollBarHeight),
             new Size(Math.Max(0, this.clientWidth - this.hoursLabelWidth),
             spaceHeight));
-          return rt;
         case DailyCalendar.Regions.DaysWorkspace:
           if (!this.AllDayVisible)
             return Rectangle.Empty;
