@@ -28,11 +28,11 @@ namespace BraraVo.Forms.Design
                 IImageListAccessor il = context.Instance as IImageListAccessor;
                 if (il != null)
                 {
-                    ImageList imImgList = il.GetImageList();
-                    if (imImgList != null)
+                    ImageList imageList = il.GetImageList();
+                    if (imageList != null)
                     {
-                        if (index < imImgList.Images.Count)
-                            im = imImgList.Images[index];
+                        if (index < imageList.Images.Count)
+                            im = imageList.Images[index];
                     }
                 }
             }
